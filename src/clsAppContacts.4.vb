@@ -391,7 +391,6 @@ Partial Public Class clsAppContacts
 
 #Region "Filter"
 
-    Private WithEvents txtFilter_Text As String
 
     ''' <summary>
     ''' Does nothing when no filter text is set. Otherwise it keeps the filter type, clears the text

@@ -1,0 +1,3 @@
+Public Class frmSelectSpeechFields
+    Inherits Form
+End Class
