@@ -471,6 +471,7 @@ Partial Public Class clsAppContacts
             modGlobals.PoomMinDate = modGlobals.PoomMinDate
 
             SpeakList = New ArrayList
+            CommandList = New ArrayList
 
             ' Strings must exist before LocalizeStrings fills it from CONTACT.XML below.
             Strings = New clsContactStrings
@@ -480,6 +481,7 @@ Partial Public Class clsAppContacts
                 .LocalizeControls("CONTACT.XML", Nothing)
                 .LocalizeStrings(CType(Strings, Object), "CONTACT.XML", "")
             End With
+            MyCaption = Me.Text
 
             ' Idee: der Speechtyp 1 (weil in der locale.XML als Presenter 1 auf den Wert 1
             ' gesetzt) erlaubt das vorlesen der Daten nach Mimik Eingabe mit DTMF
@@ -533,6 +535,7 @@ Partial Public Class clsAppContacts
 
             Try
                 'Contact Data für andere Apps vorbereiten/registrieren
+                m_Del_ContactData = AddressOf On_ContactData
                 Pronto.Applications.Connection.AppConnectionContactData.RegisterContactData(m_Del_ContactData)
             Catch ex As Exception
             End Try

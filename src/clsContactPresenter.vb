@@ -56,5 +56,10 @@ Partial Public Class clsAppContacts
         End Sub
         Public Sub SortIndexToLastContact()
         End Sub
+        Public Sub ResetPIM()
+        End Sub
+        Public Function DetailFieldsSpeechText() As String
+            Return ""
+        End Function
     End Class
 End Class
