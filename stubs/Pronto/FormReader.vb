@@ -38,11 +38,16 @@ Namespace Pronto
         End Sub
 
         Private Sub Attach(ByVal parent As Control)
+            AddHandler parent.ControlAdded, Sub(sender As Object, e As ControlEventArgs) AttachControl(e.Control)
             For Each ctl As Control In parent.Controls
-                AddHandler ctl.GotFocus, AddressOf Control_GotFocus
-                AddHandler ctl.TextChanged, AddressOf Control_TextChanged
-                Attach(ctl)
+                AttachControl(ctl)
             Next
+        End Sub
+
+        Private Sub AttachControl(ByVal ctl As Control)
+            AddHandler ctl.GotFocus, AddressOf Control_GotFocus
+            AddHandler ctl.TextChanged, AddressOf Control_TextChanged
+            Attach(ctl)
         End Sub
 
         Public ReadOnly Property IsFocusedElementMessage() As Boolean
