@@ -1,0 +1,102 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmSelectType
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Private mainMenu1 As System.Windows.Forms.MainMenu
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.mainMenu1 = New System.Windows.Forms.MainMenu
+        Me.L_Type = New System.Windows.Forms.Label
+        Me.TB_Type = New Pronto.Controls.TextBox
+        Me.L_BrailleFieldMode = New System.Windows.Forms.Label
+        Me.LB_BrailleFieldMode = New System.Windows.Forms.ListBox
+        Me.BT_OK = New System.Windows.Forms.Button
+        Me.BT_Cancel = New System.Windows.Forms.Button
+        Me.SuspendLayout()
+        '
+        'L_Type
+        '
+        Me.L_Type.Location = New System.Drawing.Point(3, 30)
+        Me.L_Type.Name = "L_Type"
+        Me.L_Type.Size = New System.Drawing.Size(250, 18)
+        Me.L_Type.Text = "field numbers"
+        '
+        'TB_Type
+        '
+        Me.TB_Type.Location = New System.Drawing.Point(3, 50)
+        Me.TB_Type.Name = "TB_Type"
+        Me.TB_Type.Size = New System.Drawing.Size(267, 23)
+        Me.TB_Type.TabIndex = 0
+        '
+        'L_BrailleFieldMode
+        '
+        Me.L_BrailleFieldMode.Location = New System.Drawing.Point(3, 80)
+        Me.L_BrailleFieldMode.Name = "L_BrailleFieldMode"
+        Me.L_BrailleFieldMode.Size = New System.Drawing.Size(115, 18)
+        Me.L_BrailleFieldMode.Text = "braille field names"
+        '
+        'LB_BrailleFieldMode
+        '
+        Me.LB_BrailleFieldMode.Location = New System.Drawing.Point(120, 80)
+        Me.LB_BrailleFieldMode.Name = "LB_BrailleFieldMode"
+        Me.LB_BrailleFieldMode.Size = New System.Drawing.Size(150, 18)
+        Me.LB_BrailleFieldMode.TabIndex = 1
+        '
+        'BT_OK
+        '
+        Me.BT_OK.Location = New System.Drawing.Point(20, 140)
+        Me.BT_OK.Name = "BT_OK"
+        Me.BT_OK.Size = New System.Drawing.Size(100, 18)
+        Me.BT_OK.TabIndex = 2
+        Me.BT_OK.Text = "&OK"
+        '
+        'BT_Cancel
+        '
+        Me.BT_Cancel.Location = New System.Drawing.Point(150, 140)
+        Me.BT_Cancel.Name = "BT_Cancel"
+        Me.BT_Cancel.Size = New System.Drawing.Size(100, 18)
+        Me.BT_Cancel.TabIndex = 3
+        Me.BT_Cancel.Text = "&Cancel"
+        '
+        'frmSelectType
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(638, 455)
+        Me.Controls.Add(Me.BT_Cancel)
+        Me.Controls.Add(Me.BT_OK)
+        Me.Controls.Add(Me.LB_BrailleFieldMode)
+        Me.Controls.Add(Me.L_BrailleFieldMode)
+        Me.Controls.Add(Me.TB_Type)
+        Me.Controls.Add(Me.L_Type)
+        Me.Menu = Me.mainMenu1
+        Me.Name = "frmSelectType"
+        Me.Text = "Fields"
+        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents L_Type As System.Windows.Forms.Label
+    Friend WithEvents TB_Type As Pronto.Controls.TextBox
+    Friend WithEvents L_BrailleFieldMode As System.Windows.Forms.Label
+    Friend WithEvents LB_BrailleFieldMode As System.Windows.Forms.ListBox
+    Friend WithEvents BT_OK As System.Windows.Forms.Button
+    Friend WithEvents BT_Cancel As System.Windows.Forms.Button
+
+End Class
