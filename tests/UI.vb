@@ -56,11 +56,12 @@ Public Module UI
         Loop While Date.Now < until
     End Sub
 
-    ''' <summary>An empty store and no user settings, then the given contacts stored in order.</summary>
+    ''' <summary>The standard user settings and an empty store, then the given contacts stored in order.</summary>
     Public Sub ResetStore(ParamArray contacts As Contact())
-        For Each f As String In New String() {"CONTACTUSER.XML"}
-            IO.File.Delete(IO.Path.Combine(DataFolder, f))
-        Next
+        IO.File.Delete(IO.Path.Combine(DataFolder, "CONTACTUSER.XML"))
+        clsXMLContactUser.RestoreDefaults()
+        clsContactSettings.RestoreDefaults()
+        clsXMLContactLang.Init()
         Dim items As ContactCollection = clsContactGlobal.OL_App.Contacts.Items
         For Each c As Contact In items.Cast(Of Contact).ToList()
             c.Delete()
@@ -104,6 +105,12 @@ Public Module UI
         Pump()
     End Sub
 
+    ''' <summary>A key pressed on the form (F1 to F4 are the device keys D1 to D4).</summary>
+    Public Sub PressKey(ByVal form As Form, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {New KeyEventArgs(key)})
+        Pump()
+    End Sub
+
     Public Function ControlOf(ByVal form As Form, ByVal name As String) As Control
         Return form.Controls.Find(name, True)(0)
     End Function
@@ -127,7 +134,25 @@ Public Module UI
         Pump()
     End Sub
 
-    Public Function NewContact(ByVal first As String, ByVal last As String, Optional ByVal phone As String = "") As Contact
-        Return New Contact With {.FirstName = first, .LastName = last, .HomeTelephoneNumber = phone}
+    ''' <summary>What the stand-ins print (speech, braille, beeps, dialing, mail) while the action runs.</summary>
+    Public Function Output(ByVal action As Action) As String
+        Dim saved As IO.TextWriter = Console.Out
+        Dim captured As New IO.StringWriter
+        Console.SetOut(captured)
+        Try
+            action()
+        Finally
+            Console.SetOut(saved)
+        End Try
+        Return captured.ToString
     End Function
+
+    Public Function NewContact(ByVal first As String, ByVal last As String, Optional ByVal phone As String = "", Optional ByVal city As String = "", Optional ByVal street As String = "") As Contact
+        Return New Contact With {.FirstName = first, .LastName = last, .HomeTelephoneNumber = phone, .HomeAddressCity = city, .HomeAddressStreet = street}
+    End Function
+
+    ''' <summary>Three contacts, stored out of their display order.</summary>
+    Public Sub ThreeContacts()
+        ResetStore(NewContact("Eva", "Fink", "333", "Essen", "Eichenweg"), NewContact("Anna", "Berg", "111", "Berlin", "Ahornweg"), NewContact("Carl", "Dorn", "222", "Celle", "Birkenweg"))
+    End Sub
 End Module
