@@ -81,7 +81,7 @@ Public Class clsDataRecordContactPOOMManager
 
                 ' Eight digits, year then month then day, with no separators, to match the
                 ' ParseExact format used when writing back.
-                .AnniversaryInternString = ContactTemp.Anniversary.ToString(C_DATE_FORMAT_YYYYMMDD)
+                .AnniversaryInternString = ContactTemp.Anniversary.ToString(C_DATE_FORMAT_YYYYMMDD, CultureInfo.InvariantCulture)
 
             End If
 
@@ -94,7 +94,7 @@ Public Class clsDataRecordContactPOOMManager
 
             Else
 
-                .BirthdayInternString = ContactTemp.Birthday.ToString(C_DATE_FORMAT_YYYYMMDD)
+                .BirthdayInternString = ContactTemp.Birthday.ToString(C_DATE_FORMAT_YYYYMMDD, CultureInfo.InvariantCulture)
 
             End If
 
@@ -186,10 +186,8 @@ Public Class clsDataRecordContactPOOMManager
 
                 Else
 
-                    ' The date is read with the invariant culture but written with the current
-                    ' one, so round trips hold only while the current culture uses the Gregorian
-                    ' calendar. A malformed string throws into the outer catch, and none of the
-                    ' later fields get set.
+                    ' A malformed string throws into the outer catch, and none of the later
+                    ' fields get set.
                     ContactTemp.Anniversary = Date.ParseExact(.AnniversaryInternString, _
                                                                C_DATE_FORMAT_YYYYMMDD, _
                                                                System.Globalization.CultureInfo.InvariantCulture)

@@ -124,7 +124,7 @@ Public Class frmExport
             LB_ContactDataFields.Items.Add(objExport_Strings.txt_ContactDataFields_DisplayMask)
             LB_ContactDataFields.Items.Add(objExport_Strings.txt_ContactDataFields_DetailMask)
             LB_ContactDataFields.Items.Add(objExport_Strings.txt_ContactDataFields_DisplayAndDetailMask)
-            LB_ContactSelection.SelectedIndex = 0
+            LB_ContactDataFields.SelectedIndex = 0
 
             DisplayContactDataFields(False)
 
