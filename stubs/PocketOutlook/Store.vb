@@ -117,17 +117,23 @@ Namespace InTheHand.WindowsMobile.PocketOutlook
                 c.ItemId = New ItemId(If(m_List.Count = 0, 0, m_List.Max(Function(x) x.ItemId.Value)) + 1)
                 m_List.Add(c)
                 Persist()
-                RaiseEvent ItemAdded(Me, New PimItemEventArgs(c.ItemId))
+                Later(Sub() RaiseEvent ItemAdded(Me, New PimItemEventArgs(c.ItemId)))
             Else
                 Persist()
-                RaiseEvent ItemChanged(Me, New PimItemEventArgs(c.ItemId))
+                Later(Sub() RaiseEvent ItemChanged(Me, New PimItemEventArgs(c.ItemId)))
             End If
+        End Sub
+
+        ''' <summary>As on the device, the store tells of a change once the caller's work is done.</summary>
+        Private Shared Sub Later(ByVal notify As Action)
+            Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+            If context Is Nothing Then notify() Else context.Post(Sub(state) notify(), Nothing)
         End Sub
 
         Friend Sub Remove(ByVal c As Contact)
             If Not m_List.Remove(c) Then Exit Sub
             Persist()
-            RaiseEvent ItemDeleted(Me, New PimItemEventArgs(c.ItemId))
+            Later(Sub() RaiseEvent ItemDeleted(Me, New PimItemEventArgs(c.ItemId)))
         End Sub
 
         Private Sub Persist()
