@@ -174,6 +174,33 @@ Public Class CoreTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub TheLineHintIsSpokenOnceAfterEachReturnToTheWindow()
+        UI.Run(Sub()
+                   ThreeContacts()
+                   IO.File.WriteAllText(IO.Path.Combine(DataFolder, "CONTACT.XML"), "<DATA><clsAppContacts><txtDisplay AutoSpeech=""cursor keys move"" /></clsAppContacts></DATA>")
+                   Dim app As clsAppContacts
+                   Try
+                       app = StartApp()
+                   Finally
+                       IO.File.Delete(IO.Path.Combine(DataFolder, "CONTACT.XML"))
+                   End Try
+                   Dim other As New Form
+                   other.Show()
+                   other.Activate()
+                   Pump()
+                   Dim said As String = Output(Sub()
+                                                   app.Activate()
+                                                   Pump(800)
+                                                   Click(app, "&next contact")
+                                                   Pump(800)
+                                               End Sub)
+                   Assert.Equal(1, said.Split({"speech: cursor keys move"}, StringSplitOptions.None).Length - 1)
+                   other.Close()
+                   app.Close()
+               End Sub)
+    End Sub
+
     <Theory>
     <InlineData(2, "3")>
     <InlineData(1, "0")>

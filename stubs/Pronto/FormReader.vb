@@ -119,13 +119,18 @@ Namespace Pronto
             m_Form.CancelButton = bt
         End Sub
 
-        ''' <summary>Control texts from the form's section of the language file, where it exists.</summary>
+        ''' <summary>
+        ''' Control texts from the form's section of the language file, where it exists; an entry's
+        ''' attribute AutoSpeech is what the device speaks after that control's content.
+        ''' </summary>
         Public Sub LocalizeControls(ByVal file As String, ByVal reserved As Object)
             Dim section As XmlElement = FindSection(file, m_Form.Name)
             If section Is Nothing Then Exit Sub
             For Each entry As XmlElement In section.ChildNodes.OfType(Of XmlElement)()
                 Dim found() As Control = m_Form.Controls.Find(entry.Name, True)
-                If found.Length > 0 Then found(0).Text = entry.InnerText
+                If found.Length = 0 Then Continue For
+                found(0).Text = entry.InnerText
+                LocalisationData(found(0)).AutoSpeech = entry.GetAttribute("AutoSpeech")
             Next
         End Sub
 
