@@ -60,7 +60,9 @@ Public Class frmSelectMask
         If clsContactSettings.ActiveSetting_EditMaskProfilePosition <> LB_EditMask.SelectedIndex.ToString Then
             clsContactSettings.SetAndWriteActiveSettingsEditMaskProfile(LB_EditMask.SelectedIndex)
         End If
-        clsContactSettings.ActiveSetting_DisplayAndEditMaskParting = LB_Parting.SelectedIndex
+        If clsContactSettings.ActiveSetting_DisplayAndEditMaskParting <> LB_Parting.SelectedIndex Then
+            clsContactSettings.ActiveSetting_DisplayAndEditMaskParting = LB_Parting.SelectedIndex
+        End If
         RaiseEvent frmSelectMask_Done(System.Windows.Forms.DialogResult.OK, clsContactSettings.ActiveSetting_DisplayMasterMaskProfileFields, clsContactSettings.ActiveSetting_EditMaskProfileFields, CB_ReSort.Checked)
     End Sub
 

@@ -40,7 +40,8 @@ Public Class frmSelectType
     Public Sub StartSelection()
         ' The mask type starts from the display fields.
         TB_Type.Text = clsXMLContactUser.Get_ContactUserGeneral(If(m_Typ = "EDITTYP", "EDITTYP", "LISTTYP"))
-        LB_BrailleFieldMode.SelectedIndex = BrailleFieldMode
+        ' The mode in use, which another type dialog or a restore may have changed since.
+        LB_BrailleFieldMode.SelectedIndex = CInt(clsXMLContactUser.Get_ContactUserGeneral("BRFIELDMODE"))
         ActiveControl = TB_Type
     End Sub
 
