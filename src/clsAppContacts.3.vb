@@ -81,7 +81,7 @@ Partial Public Class clsAppContacts
         Me.txtFilterType.Name = "txtFilterType"
         Me.txtFilterType.Size = New System.Drawing.Size(144, 23)
         Me.txtFilterType.TabIndex = 12
-        Me.txtFilterType.Text = "[LastName] >= $, and [LastName] < +"
+        Me.txtFilterType.Text = "[LastName] &>= $, and [LastName] < +"
         '
         'txtDisplay
         '
