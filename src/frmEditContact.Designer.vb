@@ -37,7 +37,7 @@ Partial Class frmEditContact
         '
         Me.BT_OK.Location = New System.Drawing.Point(3, 235)
         Me.BT_OK.Name = "BT_OK"
-        Me.BT_OK.Size = New System.Drawing.Size(90, 18)
+        Me.BT_OK.Size = New System.Drawing.Size(90, 23)
         Me.BT_OK.TabIndex = 1
         Me.BT_OK.Text = "&OK"
         '
@@ -45,7 +45,7 @@ Partial Class frmEditContact
         '
         Me.BT_Cancel.Location = New System.Drawing.Point(103, 235)
         Me.BT_Cancel.Name = "BT_Cancel"
-        Me.BT_Cancel.Size = New System.Drawing.Size(90, 18)
+        Me.BT_Cancel.Size = New System.Drawing.Size(90, 23)
         Me.BT_Cancel.TabIndex = 2
         Me.BT_Cancel.Text = "&Cancel"
         '
@@ -53,7 +53,7 @@ Partial Class frmEditContact
         '
         Me.BT_Delete.Location = New System.Drawing.Point(203, 235)
         Me.BT_Delete.Name = "BT_Delete"
-        Me.BT_Delete.Size = New System.Drawing.Size(90, 18)
+        Me.BT_Delete.Size = New System.Drawing.Size(90, 23)
         Me.BT_Delete.TabIndex = 3
         Me.BT_Delete.Text = "&Delete"
         '

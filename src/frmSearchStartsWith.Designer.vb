@@ -43,7 +43,7 @@ Partial Class frmSearchStartsWith
         '
         Me.BT_OK.Location = New System.Drawing.Point(20, 60)
         Me.BT_OK.Name = "BT_OK"
-        Me.BT_OK.Size = New System.Drawing.Size(100, 18)
+        Me.BT_OK.Size = New System.Drawing.Size(100, 23)
         Me.BT_OK.TabIndex = 1
         Me.BT_OK.Text = "&OK"
         '
@@ -51,7 +51,7 @@ Partial Class frmSearchStartsWith
         '
         Me.BT_Cancel.Location = New System.Drawing.Point(150, 60)
         Me.BT_Cancel.Name = "BT_Cancel"
-        Me.BT_Cancel.Size = New System.Drawing.Size(100, 18)
+        Me.BT_Cancel.Size = New System.Drawing.Size(100, 23)
         Me.BT_Cancel.TabIndex = 2
         Me.BT_Cancel.Text = "&Cancel"
         '

@@ -102,7 +102,7 @@ Partial Class frmSelectMask
         '
         Me.BT_OK.Location = New System.Drawing.Point(20, 140)
         Me.BT_OK.Name = "BT_OK"
-        Me.BT_OK.Size = New System.Drawing.Size(100, 18)
+        Me.BT_OK.Size = New System.Drawing.Size(100, 23)
         Me.BT_OK.TabIndex = 5
         Me.BT_OK.Text = "&OK"
         '
@@ -110,7 +110,7 @@ Partial Class frmSelectMask
         '
         Me.BT_Cancel.Location = New System.Drawing.Point(150, 140)
         Me.BT_Cancel.Name = "BT_Cancel"
-        Me.BT_Cancel.Size = New System.Drawing.Size(100, 18)
+        Me.BT_Cancel.Size = New System.Drawing.Size(100, 23)
         Me.BT_Cancel.TabIndex = 6
         Me.BT_Cancel.Text = "&Cancel"
         '
