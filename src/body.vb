@@ -1,6 +1,7 @@
 Module body
 
     Public Function GetInk(ByVal txt As String) As Byte()
+        txt = txt.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}")
         txt = txt.Replace("ä", "\'e4")
         txt = txt.Replace("ö", "\'f6")
         txt = txt.Replace("ü", "\'fc")
@@ -52,12 +53,17 @@ Module body
         Dim nParsState As Integer = 0
         Dim cTag As String = ""
 
-        ' Escaped spaces are replaced first because DoTag has no case for them and would drop
-        ' them.
+        ' Escaped spaces are replaced first.
         rtf_str = rtf_str.Replace("\'20", " ")
         nLevel = 0
         nParsState = 0
         For Each c In rtf_str
+            ' "\\", "\{" and "\}" stand for the character itself.
+            If nParsState = 1 AndAlso cTag = "" AndAlso "\{}".Contains(c) Then
+                If nLevel = 1 Then loc_str &= c
+                nParsState = 0
+                Continue For
+            End If
             Select Case c
                 Case "{"c : 'start group
                     If nParsState > 0 Then
@@ -100,7 +106,7 @@ Module body
                         If cTag.Length = 3 AndAlso cTag.StartsWith("'") Then
                             DoTag(cTag, nLevel, loc_str)
                             nParsState = 0
-                        ElseIf cTag.Length >= 3 AndAlso cTag.StartsWith("u") AndAlso Not Char.IsNumber(cTag(cTag.Length - 1)) Then
+                        ElseIf cTag.Length >= 3 AndAlso cTag.StartsWith("u") AndAlso (Char.IsNumber(cTag(1)) OrElse cTag(1) = "-"c) AndAlso Not Char.IsNumber(cTag(cTag.Length - 1)) Then
                             DoTag(cTag, nLevel, loc_str)
                             nParsState = 0
                         End If
@@ -114,7 +120,7 @@ Module body
         If level <> 1 Then
             Exit Sub
         End If
-        If Tag.StartsWith("u") Then
+        If Tag.StartsWith("u") AndAlso Tag.Length > 1 AndAlso (Char.IsNumber(Tag(1)) OrElse Tag(1) = "-"c) Then
             Try
                 ' For "u8364?" the digits between "u" and the last character give ChrW(8364). If
                 ' they don't parse, the last character is appended instead.
@@ -141,6 +147,12 @@ Module body
                     str &= "Ü"
                 Case "'df"
                     str &= "ß"
+                Case Else
+                    ' any other hex escape is a code page 1252 character
+                    Dim code As Integer
+                    If Tag.StartsWith("'") AndAlso Integer.TryParse(Tag.Substring(1), Globalization.NumberStyles.HexNumber, Nothing, code) Then
+                        str &= System.Text.Encoding.GetEncoding(1252).GetString(New Byte() {CByte(code)})
+                    End If
             End Select
         End If
     End Sub

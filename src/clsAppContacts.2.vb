@@ -15,13 +15,13 @@ Partial Public Class clsAppContacts
     ''' over into this display.
     ''' </summary>
     Private Sub AppManager_On_MenuItemClick(ByVal mi As System.Windows.Forms.MenuItem) Handles AppManager.On_MenuItemClick
-        ' Any exception from clearing the flag or from ShowMe is swallowed here. The click then
-        ' has no visible effect and nothing is reported to the user.
+        ' Any exception from clearing the flag or from ShowMe is shown in a message.
         Try
             EMailContactDataModus = False
 
             ShowMe()
         Catch ex As Exception
+            Pronto.StandardDialogs.MsgBox.Show(ex.Message, Pronto.StandardDialogs.MsgBox.enButtons.OK, Pronto.StandardDialogs.MsgBox.enDefaultBt.Ok, AddressOf MsgBoxOK_done)
         End Try
     End Sub
 #End Region

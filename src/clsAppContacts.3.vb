@@ -456,8 +456,8 @@ Partial Public Class clsAppContacts
 
     Private Sub MyNew()
 
-        ' Any exception stops setup at the failing step without being reported, and the steps
-        ' after it, such as the PIM event hookup, are then not run.
+        ' Any exception stops setup at the failing step, and the steps after it, such as the PIM
+        ' event hookup, are then not run; its message is shown.
         Try
 
             AddHandler Me.Deactivate, AddressOf OnMyDeactivate
@@ -541,6 +541,7 @@ Partial Public Class clsAppContacts
             End Try
 
         Catch exBack As Exception
+            Pronto.StandardDialogs.MsgBox.Show(exBack.Message, Pronto.StandardDialogs.MsgBox.enButtons.OK, Pronto.StandardDialogs.MsgBox.enDefaultBt.Ok, AddressOf MsgBoxOK_done)
         End Try
     End Sub
 

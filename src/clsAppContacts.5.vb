@@ -557,7 +557,7 @@ Partial Public Class clsAppContacts
                     ' only separators are sent.
                     strEMailKontaktDaten = C.FirstName & ";" & C.LastName & ";" & C.CompanyName
                 Else
-                    strEMailKontaktDaten = ";;;"
+                    strEMailKontaktDaten = ";;"
                 End If
             Catch ex As Exception
             End Try

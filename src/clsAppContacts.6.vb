@@ -34,6 +34,8 @@ Partial Public Class clsAppContacts
                 TheclsContactHelper.Update()
             Catch ex As Exception
                 Str = "Err: " & ex.Message
+                TheContact_ErrorBeep(Str)
+                Exit Sub
             End Try
             pimID = TheclsContactHelper.TheContact.ItemId
             intDBIndex = TheclsContactHelper.DBIndex
@@ -109,6 +111,8 @@ Partial Public Class clsAppContacts
                 TheclsContactHelper.Update()
             Catch ex As Exception
                 Str = "Err: " & ex.Message
+                TheContact_ErrorBeep(Str)
+                Exit Sub
             End Try
             ' Read after Update so a newly inserted contact is found by its newly assigned id.
             pimID = TheclsContactHelper.TheContact.ItemId
@@ -418,7 +422,7 @@ Partial Public Class clsAppContacts
                 Try
                     TheclsContactHelper.Sort(Me.SortTypeText)
                 Catch ex As Exception
-                    Me.SortTypeText = ex.Message.ToString
+                    TheContact_ErrorBeep(ex.Message.ToString)
                 End Try
                 DoSortSpecific()
             End If
@@ -431,7 +435,7 @@ Partial Public Class clsAppContacts
                 Try
                     TheclsContactHelper.MyContactSort(Me.SortTypeText)
                 Catch ex As Exception
-                    Me.SortTypeText = ex.Message.ToString
+                    TheContact_ErrorBeep(ex.Message.ToString)
                 End Try
                 DoSortSpecific()
             End If
@@ -447,7 +451,7 @@ Partial Public Class clsAppContacts
                     Try
                         TheclsContactHelper.MyContactSortUpdate(Me.SortTypeText, intIndexOfBeforeUpdate, intIndexOfAfterUpdate, intItemIdValue, intUpdateOrInsert)
                     Catch ex As Exception
-                        Me.SortTypeText = ex.Message.ToString
+                        TheContact_ErrorBeep(ex.Message.ToString)
                     End Try
                     DoSortSpecific()
                 End If

@@ -335,7 +335,7 @@ Public Class clsVCardMainManager
                     ' Drops the trailing separator left by the loop, e.g. {"Work","Golf"} gives
                     ' "Work;Golf;" and then "Work;Golf". With no categories the field keeps its
                     ' previous value.
-                    If .Categories.Length > 0 Then
+                    If objVCardPara.Categories.Count > 0 Then
                         .Categories = .Categories.Remove(.Categories.Length - 1, 1)
                     End If
 
@@ -455,15 +455,15 @@ Public Class clsVCardMainManager
                             ' A home number marked as voice only ever fills HomeTelephoneNumber.
                             ' Once that slot is taken, a second home voice number does not drop
                             ' into Home2TelephoneNumber; it falls through to the fax, cellular and
-                            ' pager checks below. Only a home number without the voice flag is
-                            ' placed in Home2TelephoneNumber.
+                            ' pager checks below. Only a home number without the voice and the fax
+                            ' flag is placed in Home2TelephoneNumber.
                             If objPhoneLoop.IsHome = True Then
                                 If objPhoneLoop.IsVoice = True Then
                                     If .HomeTelephoneNumber.Length = 0 Then
                                         .HomeTelephoneNumber = objPhoneLoop.FullNumber
                                         Continue For
                                     End If
-                                ElseIf .Home2TelephoneNumber.Length = 0 Then
+                                ElseIf objPhoneLoop.IsFax = False AndAlso .Home2TelephoneNumber.Length = 0 Then
                                     .Home2TelephoneNumber = objPhoneLoop.FullNumber
                                     Continue For
                                 End If

@@ -132,7 +132,7 @@ Public Class frmExport
             ' Index 0 is the folder export, so the text box starts with the remembered folder.
             TB_FileOrFolder.Text = objclsExport_Settings.txt_LastExportVCardFolder
         Catch ex As Exception
-
+            MsgBox.Show(ex.Message, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
         End Try
     End Sub
 
@@ -141,6 +141,7 @@ Public Class frmExport
             ' This clears the save-as mode so that SaveAsDlg results only fill the text box.
             m_IsSaveContactDatabaseAs = False
 
+            Me.Show()
             Me.BringToFront()
             Me.LB_ExportTyp.Focus()
 
@@ -177,6 +178,7 @@ Public Class frmExport
             ' back to filling the text box, and the form is shown for normal export.
             m_IsSaveContactDatabaseAs = False
 
+            Me.Show()
             Me.BringToFront()
             Me.LB_ExportTyp.Focus()
         End Try
@@ -225,7 +227,8 @@ Public Class frmExport
     ''' <summary>
     ''' Returns True only when the export can start at once. Every path that shows a question
     ''' returns False, and the export then starts from that question's callback instead of from
-    ''' BT_OK_Click. An empty or unmatched path and a swallowed exception also end here as False.
+    ''' BT_OK_Click. An empty or unmatched path also ends here as False, as does an exception once its
+    ''' message is shown.
     ''' </summary>
     Private Function CheckEntrys() As Boolean
         Dim strFileOrPath As String
@@ -456,7 +459,7 @@ Public Class frmExport
             End If
 
         Catch ex As Exception
-
+            MsgBox.Show(ex.Message, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
         End Try
         Return False
     End Function

@@ -76,8 +76,7 @@ Public Class frmImport
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        ' MyNew swallows every exception, so a failure partway leaves the later steps undone
-        ' without notice.
+        ' A failure partway in MyNew leaves the later steps undone; its message is shown.
         MyNew()
 
     End Sub
@@ -126,7 +125,7 @@ Public Class frmImport
             CB_Delete.Checked = True
 
         Catch ex As Exception
-
+            MsgBox.Show(ex.Message, MsgBox.enButtons.OK, MsgBox.enDefaultBt.DefaultBt1, AddressOf InfoCheckEntryError_done)
         End Try
     End Sub
 
@@ -135,6 +134,7 @@ Public Class frmImport
     ' -------------------------------------------------------------------------------- 
     Public Sub Start_frmImport()
         Try
+            Show()
             BringToFront()
             ' Focus starts on the delete option, the first control in tab order.
             CB_Delete.Focus()
@@ -201,7 +201,7 @@ Public Class frmImport
     Private Function Check_Entrys() As Boolean
         ' Returns True only for an existing .vcf file in file mode, or an existing folder that
         ' holds files and only .vcf files in folder mode. Each failed rule shows one message and
-        ' stops there. An exception returns False without a message.
+        ' stops there. An exception returns False; one while listing the folder shows its message.
         Dim _StrFileOrFolderName As String
         Dim _StrMsg As String
 
@@ -245,7 +245,7 @@ Public Class frmImport
 
             ' -------  check folder exist, only *.vcf files and not empty -------
             If GetImportExportTyp() = ClsContactDefines.enImportExportTyp.ImportExportTyp_AllVCardFilesInFolder Then
-                ' An error while listing the folder returns False without a message.
+                ' An error while listing the folder shows its message and returns False.
                 Try
                     'folder
                     If clsContactUtility.ExistFolder(_StrFileOrFolderName) = False Then
@@ -291,6 +291,7 @@ Public Class frmImport
                     Return True
 
                 Catch ExpIOE As Exception
+                    MsgBox.Show(ExpIOE.Message, MsgBox.enButtons.OK, MsgBox.enDefaultBt.DefaultBt1, AddressOf InfoCheckEntryError_done)
                     Return False
                 End Try
             End If

@@ -52,7 +52,7 @@ catsch:
         FirstWord = S
         Exit Function
     End Function
-    Public Sub ChgBlanks(ByVal S As String)
+    Public Sub ChgBlanks(ByRef S As String)
         Dim I As Integer
         Dim C As String
         For I = 1 To Len(S)
@@ -248,8 +248,8 @@ catsch:
     Public Function strUnQuoteString(ByVal strQuotedString As String) As String
         strQuotedString = strQuotedString.Trim
         ' Quotes are removed only when both the first and the last character of the trimmed text
-        ' are quotes.
-        If Mid(strQuotedString, 1, 1) = Chr(34) And _
+        ' are quotes, and they are not one and the same character.
+        If strQuotedString.Length > 1 AndAlso Mid(strQuotedString, 1, 1) = Chr(34) AndAlso _
             Mid(strQuotedString, strQuotedString.Length, 1) = Chr(34) Then
             strQuotedString = Mid(strQuotedString, 2, Len(strQuotedString) - 2)
         End If
@@ -279,7 +279,7 @@ catsch:
         End If
     End Function
     Public Function StrRight(ByVal S As String, ByVal C As Integer) As String
-        StrRight = Mid(S, S.Length - C + 1, C)
+        StrRight = Mid(S, Math.Max(1, S.Length - C + 1), C)
     End Function
     Public Function StrLeft(ByVal S As String, ByVal C As Integer) As String
         StrLeft = Mid(S, 1, C)

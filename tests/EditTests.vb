@@ -202,6 +202,44 @@ Public Class EditTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub NotesKeepBackslashesAndBraces()
+        UI.Run(Sub()
+                   ThreeContacts()
+                   Dim app As clsAppContacts = StartApp()
+                   Dim notes As Func(Of frmEditContact) = Function()
+                                                              Click(app, "&open contact")
+                                                              EditForm().TheDisplay = "23,5"
+                                                              EditForm().Init_frmEditContact()
+                                                              Return EditForm()
+                                                          End Function
+                   Type(notes(), 5, "C:\notes {draft}")
+                   Press(EditForm(), "BT_OK")
+                   Assert.Equal("C:\notes {draft}", ControlOf(notes(), "TB_Field5").Text)
+                   Press(EditForm(), "BT_Cancel")
+                   app.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnEditTheStoreRefusesIsReported()
+        UI.Run(Sub()
+                   ThreeContacts()
+                   Dim app As clsAppContacts = StartApp()
+                   Dim file As String = IO.Path.Combine(DataFolder, "CONTACTS.XML")
+                   IO.File.Delete(file)
+                   IO.Directory.CreateDirectory(file)
+                   Try
+                       Click(app, "&open contact")
+                       Type(EditForm(), 31, "999")
+                       Assert.Contains("beep: ErrBeep", Output(Sub() Press(EditForm(), "BT_OK")))
+                   Finally
+                       IO.Directory.Delete(file)
+                   End Try
+                   app.Close()
+               End Sub)
+    End Sub
+
     ''' <summary>An edit that moves the contact in the sort shows it at its new place.</summary>
     <Theory>
     <InlineData("1", "")>

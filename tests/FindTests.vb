@@ -202,6 +202,20 @@ Public Class FindTests
                End Sub)
     End Sub
 
+    ''' <summary>The store cannot sort by the display line: the sort beeps and keeps its setting.</summary>
+    <Fact>
+    Public Sub ASortThatFailsIsReportedAndKeptAsSet()
+        UI.Run(Sub()
+                   ThreeContacts()
+                   Pronto.FormReader.WriteUserData(New clsXMLContactUser.clsSettingContactUserSelected With {.SORTFUNCTIONTYP = "0"}, "CONTACTUSER.XML", "SETTINGS_SELECTED")
+                   Dim app As clsAppContacts = Nothing
+                   Assert.Contains("beep: ErrBeep", Output(Sub() app = StartApp()))
+                   Dim presenter As Object = GetType(clsAppContacts).GetField("_ContactPresenter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(app)
+                   Assert.Equal("[SORTTYPE_PRONTODISPLAY]", CType(presenter, clsAppContacts.clsContactPresenter).SortTypeText)
+                   app.Close()
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub FilterKeepsTheMatchingContactsAndNoFilterRestoresAll()
         UI.Run(Sub()

@@ -101,6 +101,9 @@ Public Class ImportExportTests
                    Press(f, "BT_OK")
                    Assert.Equal({String.Join("|", "OK", P(spec), "ImportExportTyp_" & kind, delete)}, Log)
                    Assert.False(f.Visible)
+                   f.Start_frmImport()
+                   Assert.True(f.Visible)
+                   f.Close()
                    Assert.Equal(P(spec), Setting("SETTINGS_IMPORT", "txt_LastImportVCard" & key))
                    Dim again = NewImport(1 - typ, Nothing)
                    Assert.NotEqual(P(spec), Typed(again))
@@ -134,6 +137,9 @@ Public Class ImportExportTests
                    Press(f, "BT_OK")
                    Assert.Equal({String.Join("|", "OK", P("~/out.csv"), selKey, fieldsKey, "ImportExportTyp_CSVFile")}, Log)
                    Assert.False(f.Visible)
+                   f.Start_frmExport()
+                   Assert.True(f.Visible)
+                   f.Close()
                    Assert.Equal(P("~/out.csv"), Setting("SETTINGS_EXPORT", "txt_LastExportCSVFile"))
                    Assert.Equal(P("~/out.csv"), Typed(NewExport(2, Nothing)))
                End Sub)
@@ -265,7 +271,7 @@ Public Class ImportExportTests
     <Fact>
     Public Sub BodyFromTheDeviceKeepsOnlyItsText()
         PM.ContactTempDeleteAll()
-        PM.ContactsTemp_AddCurrentPoomItem(New Contact With {.BodyInk = Ink("{\rtf1 {\fonttbl {\f0 Arial;}}\f0 a\'20b\par c}")})
-        Assert.Equal("a b" & vbCr & "c", Record(0).Body)
+        PM.ContactsTemp_AddCurrentPoomItem(New Contact With {.BodyInk = Ink("{\rtf1 {\fonttbl {\f0 Arial;}}\f0 a\'20b\par c \ul d\ulnone \uc1 e}")})
+        Assert.Equal("a b" & vbCr & "c de", Record(0).Body)
     End Sub
 End Class
