@@ -106,7 +106,7 @@ Module body
                         If cTag.Length = 3 AndAlso cTag.StartsWith("'") Then
                             DoTag(cTag, nLevel, loc_str)
                             nParsState = 0
-                        ElseIf cTag.Length >= 3 AndAlso cTag.StartsWith("u") AndAlso (Char.IsNumber(cTag(1)) OrElse cTag(1) = "-"c) AndAlso Not Char.IsNumber(cTag(cTag.Length - 1)) Then
+                        ElseIf cTag.Length >= 3 AndAlso IsUnicodeTag(cTag) AndAlso Not Char.IsNumber(cTag(cTag.Length - 1)) Then
                             DoTag(cTag, nLevel, loc_str)
                             nParsState = 0
                         End If
@@ -120,7 +120,7 @@ Module body
         If level <> 1 Then
             Exit Sub
         End If
-        If Tag.StartsWith("u") AndAlso Tag.Length > 1 AndAlso (Char.IsNumber(Tag(1)) OrElse Tag(1) = "-"c) Then
+        If IsUnicodeTag(Tag) Then
             Try
                 ' For "u8364?" the digits between "u" and the last character give ChrW(8364). If
                 ' they don't parse, the last character is appended instead.
@@ -156,5 +156,10 @@ Module body
             End Select
         End If
     End Sub
+
+    ' "u" and a number, as in "u8364?"; not a control word such as "ul" or "uc1".
+    Private Function IsUnicodeTag(ByVal Tag As String) As Boolean
+        Return Tag.Length > 1 AndAlso Tag.StartsWith("u") AndAlso (Char.IsNumber(Tag(1)) OrElse Tag(1) = "-"c)
+    End Function
 
 End Module
