@@ -343,7 +343,7 @@ Partial Public Class clsAppContacts
 
     Private Sub DoMaskSort()
 
-        objfrmSort.Start_frmSelectFieldNames(clsContactSettings.ActiveSetting_SortFieldSelected, clsContactSettings.ActiveSetting_SortByDisplayMasterMask)
+        objfrmSort.Start_frmSort(clsContactSettings.ActiveSetting_SortFieldSelected, clsContactSettings.ActiveSetting_SortByDisplayMasterMask)
         objfrmSort.Show()
         objfrmSort.BringToFront()
 
@@ -478,7 +478,7 @@ Partial Public Class clsAppContacts
 #Region "Search Contact starting with Char"
 
     Private Sub DoSearchStartsWith()
-        objfrmSearchStartsWith.Start_frmSelectFieldNames()
+        objfrmSearchStartsWith.Start_frmSearchStartsWith()
         objfrmSearchStartsWith.Show()
         objfrmSearchStartsWith.BringToFront()
     End Sub
@@ -570,7 +570,7 @@ Partial Public Class clsAppContacts
 
     End Sub
 
-    Private Sub FieldNamesManagement_Done(ByVal result As System.Windows.Forms.DialogResult, ByVal FS As String, ByVal FI As Integer) Handles objfrmSelectFieldNames.Done
+    Private Sub FieldNamesManagement_Done(ByVal result As System.Windows.Forms.DialogResult, ByVal NewFieldName As String, ByVal FieldNumber As Integer) Handles objfrmSelectFieldNames.Done
 
         Try
 
@@ -612,7 +612,7 @@ Partial Public Class clsAppContacts
     ''' <summary>
     ''' Both mask settings are set first and then written in a single Write_ContactUserGeneral.
     ''' </summary>
-    Private Sub SelectMask_Done(ByVal result As System.Windows.Forms.DialogResult, ByVal strDisplayMaskFields As String, ByVal strEditMaskFields As String, ByVal boReSort As Boolean) Handles objfrmSelectMaskProfile.frmSelectMask_Done
+    Private Sub SelectMask_Done(ByVal result As System.Windows.Forms.DialogResult, ByVal strDisplayMaskFields As String, ByVal strEditMaskFields As String, ByVal boReSort As Boolean) Handles objfrmSelectMaskProfile.Done
         Try
             If result = Windows.Forms.DialogResult.OK Then
                 txtEditType.Text = strEditMaskFields

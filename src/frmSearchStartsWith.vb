@@ -17,7 +17,7 @@ Public Class frmSearchStartsWith
         End With
     End Sub
 
-    Public Sub Start_frmSelectFieldNames()
+    Public Sub Start_frmSearchStartsWith()
         TB_StartsWith.Text = ""
         ActiveControl = TB_StartsWith
     End Sub

@@ -5,7 +5,7 @@
 Public Class frmSelectFieldNames
     Private WithEvents FormReader As Pronto.FormReader
 
-    Public Event Done(ByVal result As DialogResult, ByVal FS As String, ByVal FI As Integer)
+    Public Event Done(ByVal result As DialogResult, ByVal NewFieldName As String, ByVal FieldNumber As Integer)
 
     Public Sub New()
         InitializeComponent()

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Mask profile dialog: which profile the display master, display detail and edit roles use, and
-''' the parting between them. The result goes to the caller through frmSelectMask_Done.
+''' the parting between them. The result goes to the caller through Done.
 ''' </summary>
 Public Class frmSelectMask
     Private WithEvents FormReader As Pronto.FormReader
@@ -12,7 +12,7 @@ Public Class frmSelectMask
         Public txt_Parting_DetailAndEdit As String = "detail and edit mask follow display mask"
     End Class
 
-    Public Event frmSelectMask_Done(ByVal result As DialogResult, ByVal strDisplayMaskFields As String, ByVal strEditMaskFields As String, ByVal boReSort As Boolean)
+    Public Event Done(ByVal result As DialogResult, ByVal strDisplayMaskFields As String, ByVal strEditMaskFields As String, ByVal boReSort As Boolean)
 
     Public Sub New()
         InitializeComponent()
@@ -63,11 +63,11 @@ Public Class frmSelectMask
         If clsContactSettings.ActiveSetting_DisplayAndEditMaskParting <> LB_Parting.SelectedIndex Then
             clsContactSettings.ActiveSetting_DisplayAndEditMaskParting = LB_Parting.SelectedIndex
         End If
-        RaiseEvent frmSelectMask_Done(System.Windows.Forms.DialogResult.OK, clsContactSettings.ActiveSetting_DisplayMasterMaskProfileFields, clsContactSettings.ActiveSetting_EditMaskProfileFields, CB_ReSort.Checked)
+        RaiseEvent Done(System.Windows.Forms.DialogResult.OK, clsContactSettings.ActiveSetting_DisplayMasterMaskProfileFields, clsContactSettings.ActiveSetting_EditMaskProfileFields, CB_ReSort.Checked)
     End Sub
 
     Private Sub BT_Cancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BT_Cancel.Click
-        RaiseEvent frmSelectMask_Done(System.Windows.Forms.DialogResult.Cancel, "", "", False)
+        RaiseEvent Done(System.Windows.Forms.DialogResult.Cancel, "", "", False)
     End Sub
 
     ' The window's X acts as Cancel and only hides the form.

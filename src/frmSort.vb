@@ -37,7 +37,7 @@ Public Class frmSort
         End With
     End Sub
 
-    Public Sub Start_frmSelectFieldNames(ByVal strSortField As String, ByVal intSortByDisplayMasterMask As Integer)
+    Public Sub Start_frmSort(ByVal strSortField As String, ByVal intSortByDisplayMasterMask As Integer)
         m_strSortField = strSortField
         m_intSortByDisplayMasterMask = intSortByDisplayMasterMask
         ' a field not in the list selects the display master mask
