@@ -463,12 +463,10 @@ Partial Public Class clsAppContacts
             AddHandler Me.Deactivate, AddressOf OnMyDeactivate
 
             ' Nur mit gesetztem Menu Item wird die Applikation in Liste anerkannt!
-            AppManager = New Pronto.AppManager(CType(Me, System.Windows.Forms.Form))
+            AppManager = New Pronto.AppManager(Me)
             ' The braille shortcut is appended after localization, so it is the same in both
             ' languages.
             AppManager.AddMenuItem(LocalizableMenuText("Address book", "Adressbuch") + " d+B9B7B8", Pronto.AppManager.MenuSection.Applications, 1000)
-
-            modGlobals.PoomMinDate = modGlobals.PoomMinDate
 
             SpeakList = New ArrayList
             CommandList = New ArrayList
@@ -476,10 +474,10 @@ Partial Public Class clsAppContacts
             ' Strings must exist before LocalizeStrings fills it from CONTACT.XML below.
             Strings = New clsContactStrings
 
-            FormReader = New Pronto.FormReader(CType(Me, System.Windows.Forms.Form), False)
+            FormReader = New Pronto.FormReader(Me, False)
             With FormReader
                 .LocalizeControls("CONTACT.XML", Nothing)
-                .LocalizeStrings(CType(Strings, Object), "CONTACT.XML", "")
+                .LocalizeStrings(Strings, "CONTACT.XML", "")
             End With
             MyCaption = Me.Text
 

@@ -132,27 +132,27 @@ Partial Public Class clsAppContacts
     ''' <summary>
     ''' Child forms are created on demand, so any of them may still be Nothing when the app closes.
     ''' </summary>
-    Private Sub SetAppClosing(ByVal XXType As frmSelectType)
-        If XXType Is Nothing Then
+    Private Sub SetAppClosing(ByVal ChildForm As frmSelectType)
+        If ChildForm Is Nothing Then
             Exit Sub
         End If
-        XXType.Close()
+        ChildForm.Close()
     End Sub
 
-    Private Sub SetAppClosing(ByVal XXType As frmEditContact)
-        If XXType Is Nothing Then
+    Private Sub SetAppClosing(ByVal ChildForm As frmEditContact)
+        If ChildForm Is Nothing Then
             Exit Sub
         End If
         ' The edit form is told the app is closing before it is closed.
-        XXType.AppClosing = True
-        XXType.Close()
+        ChildForm.AppClosing = True
+        ChildForm.Close()
     End Sub
 
-    Private Sub SetAppClosing(ByVal XXType As frmSelectFilter)
-        If XXType Is Nothing Then
+    Private Sub SetAppClosing(ByVal ChildForm As frmSelectFilter)
+        If ChildForm Is Nothing Then
             Exit Sub
         End If
-        XXType.Close()
+        ChildForm.Close()
     End Sub
 
 #End Region
@@ -708,7 +708,6 @@ Partial Public Class clsAppContacts
                 End Try
             End If
 
-            strInfo = ""
             strInfo = Strings.txt_SelectedDisplayMasterMask & " " & clsContactSettings.GetMaskProfile(intPos).strMaskProfileName
 
             If strInfo.Length > 0 Then
@@ -790,7 +789,6 @@ Partial Public Class clsAppContacts
                 End Try
             End If
 
-            strInfo = ""
             strInfo = Strings.txt_SelectedDisplayMasterMask & " " & clsContactSettings.GetMaskProfile(intPos).strMaskProfileName
             If strInfo.Length > 0 Then
                 Speak(strInfo)

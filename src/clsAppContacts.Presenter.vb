@@ -15,8 +15,6 @@ Partial Public Class clsAppContacts
 
 
         Public Sub UpdateContact(ByVal boDeleteWebPageEntry As Boolean, ByVal boDeleteAnniversaryEntry As Boolean, ByVal boDeleteBirthdayEntry As Boolean)
-            Dim Str As String
-            Dim intDBIndex As Integer
             Dim pimID As InTheHand.WindowsMobile.PocketOutlook.ItemId
 
 
@@ -33,12 +31,10 @@ Partial Public Class clsAppContacts
             Try
                 TheclsContactHelper.Update()
             Catch ex As Exception
-                Str = "Err: " & ex.Message
-                TheContact_ErrorBeep(Str)
+                TheContact_ErrorBeep("Err: " & ex.Message)
                 Exit Sub
             End Try
             pimID = TheclsContactHelper.TheContact.ItemId
-            intDBIndex = TheclsContactHelper.DBIndex
             DoRestrict()
             DoSort()
             ' The saved contact may no longer match the filter; then the filter is cleared and the
@@ -59,19 +55,15 @@ Partial Public Class clsAppContacts
             End If
         End Sub
 
-        'CODE002
         Public Sub UpdateContactMySort(ByVal boDeleteWebPageEntry As Boolean, ByVal boDeleteAnniversaryEntry As Boolean, ByVal boDeleteBirthdayEntry As Boolean)
             ' 0 forces a full resort, 1 updates the sort for a stored contact, 2 inserts a new
             ' one; any doubt falls back to 0.
             Dim intUpdateOrInsert As Integer = 0
-            Dim Str As String
-            Dim intDBIndex As Integer
             Dim pimID As InTheHand.WindowsMobile.PocketOutlook.ItemId
             Dim IntItemIDAfterUpdate As Integer
             Dim intIndexOfBeforeUpdate As Integer
             Dim intIndexOfAfterUpdate As Integer
 
-            intUpdateOrInsert = 0
             IntItemIDAfterUpdate = 0
             intIndexOfBeforeUpdate = -1
             intIndexOfAfterUpdate = -1
@@ -82,7 +74,7 @@ Partial Public Class clsAppContacts
             Try
                 ' A stored contact has a nonzero ItemId value, so 0 marks a contact not yet
                 ' written; a missing contact throws here and falls back to a full resort.
-                If CType(TheclsContactHelper.TheContact.ItemId.Value, Integer) = 0 Then
+                If TheclsContactHelper.TheContact.ItemId.Value = 0 Then
                     intUpdateOrInsert = 2
                 Else
                     intUpdateOrInsert = 1
@@ -110,16 +102,14 @@ Partial Public Class clsAppContacts
             Try
                 TheclsContactHelper.Update()
             Catch ex As Exception
-                Str = "Err: " & ex.Message
-                TheContact_ErrorBeep(Str)
+                TheContact_ErrorBeep("Err: " & ex.Message)
                 Exit Sub
             End Try
             ' Read after Update so a newly inserted contact is found by its newly assigned id.
             pimID = TheclsContactHelper.TheContact.ItemId
-            intDBIndex = TheclsContactHelper.DBIndex
 
             Try
-                IntItemIDAfterUpdate = CType(TheclsContactHelper.TheContact.ItemId.Value, Integer)
+                IntItemIDAfterUpdate = TheclsContactHelper.TheContact.ItemId.Value
             Catch ex As Exception
                 IntItemIDAfterUpdate = 0
             End Try
@@ -153,7 +143,7 @@ Partial Public Class clsAppContacts
             If intUpdateOrInsert = 0 Then
                 DoSortMySort()
             Else
-                DoSortUpdate(intIndexOfBeforeUpdate, intIndexOfAfterUpdate, CType(TheclsContactHelper.TheContact.ItemId.Value, Integer), intUpdateOrInsert)
+                DoSortUpdate(intIndexOfBeforeUpdate, intIndexOfAfterUpdate, TheclsContactHelper.TheContact.ItemId.Value, intUpdateOrInsert)
                 ' If the incremental sort left the counts out of step, rebuild the sort from
                 ' scratch.
                 If TheclsContactHelper.objclsContactMySort.CountEntry <> TheclsContactHelper.TheContacts.Count Then
@@ -197,7 +187,7 @@ Partial Public Class clsAppContacts
                 Dim i As Integer
 
                 For i = 0 To TheclsContactHelper.TheContacts.Count - 1
-                    If CType(TheclsContactHelper.TheContacts(i), InTheHand.WindowsMobile.PocketOutlook.Contact).ItemId.Equals(PimItemID) Then
+                    If TheclsContactHelper.TheContacts(i).ItemId.Equals(PimItemID) Then
                         MyContactsIndexOf = i
                         Exit For
                     End If
@@ -212,9 +202,6 @@ Partial Public Class clsAppContacts
             Try
                 TheclsContactHelper.SetCurrentContact()
             Catch ex As Exception
-                Dim Str As String
-
-                Str = "Err: " & ex.Message
             End Try
         End Sub
 
@@ -319,18 +306,15 @@ Partial Public Class clsAppContacts
             Dim FilterIndex As Long
             Dim S As String
 
-            Dim Field2Excludeheight As Integer
-            Dim Field2Includeheight As Integer
+            Dim DollarPosition As Integer
+            Dim AsteriskPosition As Integer
 
-            Dim Field2Includeheight2 As Integer
+            Dim PlusPosition As Integer
 
             Dim Filters As Collection
             Dim FilterStrings As Collection
             Dim ThisFilter As String = ""
             Dim SRestrict As String = ""
-
-            Filters = New Collection
-            FilterStrings = New Collection
 
             ' NoneFound is cleared before each restriction and handed to Restrict; PrepareLines
             ' reads it afterwards to present an empty result.
@@ -346,12 +330,12 @@ Partial Public Class clsAppContacts
 
             For ListIndex = 1 To Filters.Count
                 S = CType(Filters.Item(ListIndex), String)
-                Field2Excludeheight = InStr(S, "$")
-                Field2Includeheight = InStr(S, "*")
-                Field2Includeheight2 = InStr(S, "+")
+                DollarPosition = InStr(S, "$")
+                AsteriskPosition = InStr(S, "*")
+                PlusPosition = InStr(S, "+")
 
 
-                If (Field2Excludeheight > 0) Then
+                If (DollarPosition > 0) Then
                     If FilterIndex <= FilterStrings.Count Then
                         ' FilterIndex stays 1, so every "$" template takes the first filter
                         ' string, and a missing string yields "".
@@ -367,15 +351,15 @@ Partial Public Class clsAppContacts
                         ' The placeholder is replaced by the quoted filter text padded with
                         ' spaces; an empty filter drops the whole template instead of restricting
                         ' on "".
-                        S = Mid(S, 1, Field2Excludeheight - 1) & " " & """" & ThisFilter & """" & " " & Mid(S, Field2Excludeheight + 1)
+                        S = Mid(S, 1, DollarPosition - 1) & " " & """" & ThisFilter & """" & " " & Mid(S, DollarPosition + 1)
                     End If
-                ElseIf (Field2Includeheight > 0) Then
+                ElseIf (AsteriskPosition > 0) Then
                     If ThisFilter = "" Then
                         S = ""
                     Else
-                        S = Mid(S, 1, Field2Includeheight - 1) & " " & """" & ThisFilter & """" & " " & Mid(S, Field2Includeheight + 1)
+                        S = Mid(S, 1, AsteriskPosition - 1) & " " & """" & ThisFilter & """" & " " & Mid(S, AsteriskPosition + 1)
                     End If
-                ElseIf (Field2Includeheight2 > 0) Then
+                ElseIf (PlusPosition > 0) Then
                     If ThisFilter = "" Then
                         S = ""
                     Else
@@ -383,7 +367,7 @@ Partial Public Class clsAppContacts
                         ' becomes "Mj"; used as an exclusive upper bound, this matches every value
                         ' that starts with "Mi".
                         ThisFilter = Mid(ThisFilter, 1, ThisFilter.Length - 1) & Chr(Asc(Mid(ThisFilter, ThisFilter.Length, 1)) + 1)
-                        S = Mid(S, 1, Field2Includeheight2 - 1) & " " & """" & ThisFilter & """" & " " & Mid(S, Field2Includeheight2 + 1)
+                        S = Mid(S, 1, PlusPosition - 1) & " " & """" & ThisFilter & """" & " " & Mid(S, PlusPosition + 1)
                     End If
                 End If
 
@@ -422,7 +406,7 @@ Partial Public Class clsAppContacts
                 Try
                     TheclsContactHelper.Sort(Me.SortTypeText)
                 Catch ex As Exception
-                    TheContact_ErrorBeep(ex.Message.ToString)
+                    TheContact_ErrorBeep(ex.Message)
                 End Try
                 DoSortSpecific()
             End If
@@ -435,7 +419,7 @@ Partial Public Class clsAppContacts
                 Try
                     TheclsContactHelper.MyContactSort(Me.SortTypeText)
                 Catch ex As Exception
-                    TheContact_ErrorBeep(ex.Message.ToString)
+                    TheContact_ErrorBeep(ex.Message)
                 End Try
                 DoSortSpecific()
             End If
@@ -451,7 +435,7 @@ Partial Public Class clsAppContacts
                     Try
                         TheclsContactHelper.MyContactSortUpdate(Me.SortTypeText, intIndexOfBeforeUpdate, intIndexOfAfterUpdate, intItemIdValue, intUpdateOrInsert)
                     Catch ex As Exception
-                        TheContact_ErrorBeep(ex.Message.ToString)
+                        TheContact_ErrorBeep(ex.Message)
                     End Try
                     DoSortSpecific()
                 End If
@@ -476,7 +460,7 @@ Partial Public Class clsAppContacts
                     ' listed contact, which becomes TheContact before DBIndex is moved.
                     For Each TheclsContactHelper.m_ContactWorkHelper In TheclsContactHelper.TheContacts
                         ' Positions start at 1 to match DBIndex.
-                        TheclsContactHelper.objclsContactSpecificSort.InsertSpecificSortData(i, CType(TheclsContactHelper.m_ContactWorkHelper.ItemId.Value, Integer), TheclsContactHelper.objclsContactSpecificSort.GetMonthAndDayDifferenceFromNow(TheclsContactHelper.m_ContactWorkHelper.Birthday))
+                        TheclsContactHelper.objclsContactSpecificSort.InsertSpecificSortData(i, TheclsContactHelper.m_ContactWorkHelper.ItemId.Value, TheclsContactHelper.objclsContactSpecificSort.GetMonthAndDayDifferenceFromNow(TheclsContactHelper.m_ContactWorkHelper.Birthday))
                         i = i + 1
                     Next
                     TheclsContactHelper.TheContact = TheclsContactHelper.m_ContactWorkHelper

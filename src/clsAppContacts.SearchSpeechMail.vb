@@ -7,8 +7,7 @@ Partial Public Class clsAppContacts
     Private Sub DoFavoriteSettingsLoad()
         Call Pronto.Audio.BusyBeep_Start(ThreadPriority.Highest, "Progress.wav", False)
         Try
-            Dim MsgStr As String = ""
-            MsgStr = Strings.txt_FavoriteMasksLoaded
+            Dim MsgStr As String = Strings.txt_FavoriteMasksLoaded
 
             ' A favourite position at or beyond the number of profiles falls back to profile 0,
             ' and the not-found note is added to the message. For example, with 3 profiles,
@@ -350,8 +349,8 @@ Partial Public Class clsAppContacts
     ''' consumed so FormReader does not handle them as well.
     ''' </summary>
     Private Sub FormReader_ON_DeviceKey(ByVal c As Pronto.FormReader.clsControl, ByVal ie As Pronto.Keyboard.clsDeviceKeys, ByRef Consumed As Boolean) Handles FormReader.ON_DeviceKey
-        Dim DB10 As String = ie.DeviceKeyString.Replace("B90", "B9")
-        Select Case DB10
+        Dim DeviceKey As String = ie.DeviceKeyString.Replace("B90", "B9")
+        Select Case DeviceKey
             Case "D1"
                 AddCommand("PrevNoSpeech")
                 Consumed = True
@@ -366,8 +365,8 @@ Partial Public Class clsAppContacts
     ''' position also loses its descriptions. Only the display content is read.
     ''' </summary>
     Private Sub FormReader_ON_NeedDescription(ByVal C As Pronto.FormReader.clsControl) Handles FormReader.ON_NeedDescription
-        Dim LRTP As String = C.C.Left.ToString & ":" & C.C.Top.ToString
-        Select Case LRTP
+        Dim ControlPosition As String = C.C.Left.ToString & ":" & C.C.Top.ToString
+        Select Case ControlPosition
             Case Me.txtDisplay.Left.ToString & ":" & Me.txtDisplay.Top.ToString
                 C.BRLDescription = ""
                 C.SPCDescription = ""
@@ -497,7 +496,7 @@ Partial Public Class clsAppContacts
         Catch ex As Exception
             intProcessState = 3 'Fehlercode
         End Try
-    End Sub 'OnContactData
+    End Sub 'On_ContactData
 
     ''' <summary>
     ''' Answers the mail app's request with an empty address, using the CC, BCC or To kind it asked
@@ -506,8 +505,8 @@ Partial Public Class clsAppContacts
     Private Sub DoReturnToEmailWithoutAddress()
         Try
             Dim R As Integer = 0
-            Dim strStrNr As String = ""
-            Dim strTyp As String = ""
+            Dim strEMailAddress As String = ""
+            Dim strShow As String = ""
             Dim enContactData As Pronto.Applications.Connection.AppConnectionContactData.enContactDataTyp
             If EMailContactDataModus = False Then
                 Exit Sub
@@ -521,7 +520,7 @@ Partial Public Class clsAppContacts
                 Case Else
                     enContactData = Pronto.Applications.Connection.AppConnectionContactData.enContactDataTyp.contactdatatypMailTo
             End Select
-            Pronto.Applications.Connection.AppConnectionContactData.ContactData(strStrNr, strTyp, enContactData, R)
+            Pronto.Applications.Connection.AppConnectionContactData.ContactData(strEMailAddress, strShow, enContactData, R)
         Catch ex As Exception
         End Try
     End Sub
@@ -534,7 +533,7 @@ Partial Public Class clsAppContacts
         Dim R As Integer = 0
         Dim strEMailKontaktDaten As String = ""
         Dim enContactData As Pronto.Applications.Connection.AppConnectionContactData.enContactDataTyp
-        Dim EmailAddresses As New clsEmailAddresses
+        Dim EmailAddresses As clsEmailAddresses
         Try
             If EMailContactDataModus = False Then
                 Exit Sub
@@ -575,8 +574,7 @@ Partial Public Class clsAppContacts
             End If
 
 
-            Dim i As Integer = 0
-            EmailAddresses = ContactPresenter.EmailAddresses(i)
+            EmailAddresses = ContactPresenter.EmailAddresses(0)
             ' With no address the user decides whether to return without one. One address is sent
             ' straight away. Several addresses open the picker.
             If EmailAddresses.Count = 0 Then
@@ -692,7 +690,7 @@ Partial Public Class clsAppContacts
                 ' With sort function "1", a change to the item this app just updated or inserted
                 ' is handled once by the AfterUpdateOrInsert refresh. The stored ID is reset to 0
                 ' so later changes to that item take the plain path.
-                If CInt(e.ItemId.Value) = ContactPresenter.GetUpdateOrInsertItemID Then
+                If e.ItemId.Value = ContactPresenter.GetUpdateOrInsertItemID Then
                     ContactPresenter.SetUpdateOrInsertItemID(0)
                     AddCommand("ItemChangedAfterUpdateOrInsert")
                 Else
