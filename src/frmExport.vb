@@ -7,8 +7,8 @@ Public Class frmExport
     ''' CONTACTSELECTIONTYPE_* and C_CONTACTDATAFIELDSTYPE_* keys built in Do_ExportDialog.
     ''' </summary>
     Public Delegate Sub Done_ExportDialogEventHandler(ByVal result As System.Windows.Forms.DialogResult, ByVal strFileNameAndPath As String, _
-                            ByVal strContatcSelectionTypPara As String, ByVal strContactDataFieldsTypPara As String, _
-                            ByVal enImportTyp As clsContactDefines.enImportExportTyp)
+                            ByVal strContactSelectionTypPara As String, ByVal strContactDataFieldsTypPara As String, _
+                            ByVal enExportTyp As clsContactDefines.enImportExportTyp)
     ''' <summary>
     ''' Reports the result of the save-contact-database-as flow with the chosen path.
     ''' </summary>
@@ -152,20 +152,20 @@ Public Class frmExport
     Public Sub Start_frmExport_SaveContactDatabaseAs()
         Dim strFolder As String
         Dim strFileName As String
-        Dim boFolderHasMediaName As Boolean
+        Dim boPathHasInvalidChars As Boolean
 
         Try
             m_IsSaveContactDatabaseAs = True
 
-            boFolderHasMediaName = False
+            boPathHasInvalidChars = False
             ' When the stored path yields no folder or file name, the defaults below are used.
-            strFolder = clsContactUtility.GetFolderNameFromPath(objclsExport_Settings.txt_LastSaveContactDatabaseAS, boFolderHasMediaName)
+            strFolder = clsContactUtility.GetFolderNameFromPath(objclsExport_Settings.txt_LastSaveContactDatabaseAS, boPathHasInvalidChars)
             If strFolder.Length = 0 Then
                 strFolder = C_FOLDERNAME_DEFAULT
             End If
 
-            boFolderHasMediaName = False
-            strFileName = clsContactUtility.GetFileNameFromPath(objclsExport_Settings.txt_LastSaveContactDatabaseAS, boFolderHasMediaName)
+            boPathHasInvalidChars = False
+            strFileName = clsContactUtility.GetFileNameFromPath(objclsExport_Settings.txt_LastSaveContactDatabaseAS, boPathHasInvalidChars)
             If strFileName.Length = 0 Then
                 strFileName = C_FILENAME_DEFAULT
             End If
@@ -235,13 +235,10 @@ Public Class frmExport
         Dim strMsg As String
         Dim strFolderToCheck As String
         Dim strFileExt As String
-        Dim boPathHasMediaName As Boolean
+        Dim boPathHasInvalidChars As Boolean
 
         Try
             strFileOrPath = Me.TB_FileOrFolder.Text
-            strFolderToCheck = ""
-            strFileExt = ""
-            boPathHasMediaName = False
 
             If strFileOrPath.Length = 0 Then
                 strMsg = objExport_Strings.Msg_FileOrFolderNameMissing
@@ -255,10 +252,9 @@ Public Class frmExport
             If GetExportTyp() = clsContactDefines.enImportExportTyp.ImportExportTyp_CSVFile Then
 
                 ' strFileOrPath contains a valid csv filename
-                strFileExt = strFileOrPath.ToLower
                 ' The check is case-insensitive because the path was lowered. For example, "A.CSV"
                 ' passes.
-                If strFileExt.EndsWith(".csv") = False Then
+                If strFileOrPath.ToLower.EndsWith(".csv") = False Then
                     strMsg = objExport_Strings.Msg_NoCSVFileExtension
                     clsContactUtility.ReplaceDollar(strMsg, strFileOrPath)
                     MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
@@ -266,11 +262,11 @@ Public Class frmExport
                 End If
 
                 ' strFileOrPath contains a valid filename
-                boPathHasMediaName = False
+                boPathHasInvalidChars = False
                 ' The result only checks that a file name stands before the extension. The folder
                 ' is taken from the same path further down.
-                strFolderToCheck = clsContactUtility.GetFileNameWithoutExtensionFromPath(strFileOrPath, boPathHasMediaName)
-                If boPathHasMediaName = True Then
+                strFolderToCheck = clsContactUtility.GetFileNameWithoutExtensionFromPath(strFileOrPath, boPathHasInvalidChars)
+                If boPathHasInvalidChars = True Then
                     strMsg = objExport_Strings.Msg_PathHasInvalidChars
                     clsContactUtility.ReplaceDollar(strMsg, strFileOrPath)
                     MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
@@ -294,9 +290,9 @@ Public Class frmExport
 
 
                 ' strFileOrPath contains a valid path
-                boPathHasMediaName = False
-                strFolderToCheck = clsContactUtility.GetFolderNameFromPath(strFileOrPath, boPathHasMediaName)
-                If boPathHasMediaName = True Then
+                boPathHasInvalidChars = False
+                strFolderToCheck = clsContactUtility.GetFolderNameFromPath(strFileOrPath, boPathHasInvalidChars)
+                If boPathHasInvalidChars = True Then
                     strMsg = objExport_Strings.Msg_PathHasInvalidChars
                     clsContactUtility.ReplaceDollar(strMsg, strFileOrPath)
                     MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
@@ -328,8 +324,7 @@ Public Class frmExport
             ElseIf GetExportTyp() = clsContactDefines.enImportExportTyp.ImportExportTyp_VCardFileWithOneOrManyVCards Then
 
                 ' strFileOrPath contains a valid vcf filename
-                strFileExt = strFileOrPath.ToLower
-                If strFileExt.EndsWith(".vcf") = False Then
+                If strFileOrPath.ToLower.EndsWith(".vcf") = False Then
                     strMsg = objExport_Strings.Msg_NoVCFFileExtension
                     clsContactUtility.ReplaceDollar(strMsg, strFileOrPath)
                     MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
@@ -337,10 +332,10 @@ Public Class frmExport
                 End If
 
                 ' strFileOrPath contains a valid filename
-                boPathHasMediaName = False
+                boPathHasInvalidChars = False
                 ' This does the same check as the CSV branch, with ".vcf" in place of ".csv".
-                strFolderToCheck = clsContactUtility.GetFileNameWithoutExtensionFromPath(strFileOrPath, boPathHasMediaName)
-                If boPathHasMediaName = True Then
+                strFolderToCheck = clsContactUtility.GetFileNameWithoutExtensionFromPath(strFileOrPath, boPathHasInvalidChars)
+                If boPathHasInvalidChars = True Then
                     strMsg = objExport_Strings.Msg_PathHasInvalidChars
                     clsContactUtility.ReplaceDollar(strMsg, strFileOrPath)
                     MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
@@ -364,9 +359,9 @@ Public Class frmExport
 
 
                 ' strFileOrPath contains a valid path
-                boPathHasMediaName = False
-                strFolderToCheck = clsContactUtility.GetFolderNameFromPath(strFileOrPath, boPathHasMediaName)
-                If boPathHasMediaName = True Then
+                boPathHasInvalidChars = False
+                strFolderToCheck = clsContactUtility.GetFolderNameFromPath(strFileOrPath, boPathHasInvalidChars)
+                If boPathHasInvalidChars = True Then
                     strMsg = objExport_Strings.Msg_PathHasInvalidChars
                     clsContactUtility.ReplaceDollar(strMsg, strFileOrPath)
                     MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
@@ -440,9 +435,9 @@ Public Class frmExport
                 End If
 
                 ' strFolderToCheck contains a valid path
-                boPathHasMediaName = False
-                strFolderToCheck = clsContactUtility.GetFolderNameFromPath(strFileOrPath, boPathHasMediaName)
-                If boPathHasMediaName Then
+                boPathHasInvalidChars = False
+                strFolderToCheck = clsContactUtility.GetFolderNameFromPath(strFileOrPath, boPathHasInvalidChars)
+                If boPathHasInvalidChars Then
                     strMsg = objExport_Strings.Msg_PathHasInvalidChars
                     clsContactUtility.ReplaceDollar(strMsg, strFileOrPath)
                     MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_done)
@@ -467,7 +462,7 @@ Public Class frmExport
     Private Sub Do_ExportDialog()
 
         Dim intItemIndex As Integer
-        Dim strContatcSelectionTyp As String
+        Dim strContactSelectionTyp As String
         Dim strContactDataFieldsTyp As String
         Dim strFileOrFolder As String
         Try
@@ -479,11 +474,11 @@ Public Class frmExport
             ' These keys are handed to the Done_ExportDialog handler. Their order must match the
             ' order of the items in LB_ContactSelection: all, all filtered, current.
             If intItemIndex = 0 Then
-                strContatcSelectionTyp = "CONTACTSELECTIONTYPE_ALL"
+                strContactSelectionTyp = "CONTACTSELECTIONTYPE_ALL"
             ElseIf intItemIndex = 1 Then
-                strContatcSelectionTyp = "CONTACTSELECTIONTYPE_ALLFILTERED"
+                strContactSelectionTyp = "CONTACTSELECTIONTYPE_ALLFILTERED"
             Else
-                strContatcSelectionTyp = "CONTACTSELECTIONTYPE_CURRENT"
+                strContactSelectionTyp = "CONTACTSELECTIONTYPE_CURRENT"
             End If
 
             intItemIndex = Me.LB_ContactDataFields.SelectedIndex
@@ -508,7 +503,7 @@ Public Class frmExport
             ' raised, so it is remembered whatever the handler does.
             Write_Export_Settings(GetExportTyp(), strFileOrFolder)
             ' GetExportTyp is read again here. The same type was already used to store the path.
-            RaiseEvent Done_ExportDialog(System.Windows.Forms.DialogResult.OK, strFileOrFolder, strContatcSelectionTyp, strContactDataFieldsTyp, GetExportTyp)
+            RaiseEvent Done_ExportDialog(System.Windows.Forms.DialogResult.OK, strFileOrFolder, strContactSelectionTyp, strContactDataFieldsTyp, GetExportTyp)
 
             ' The form is hidden only after the handler has returned.
             Me.Hide()
@@ -540,7 +535,6 @@ Public Class frmExport
             Dim strFolderName As String
             Dim dirFolder As System.IO.DirectoryInfo
             Dim intPos As Integer
-            Dim strSearchPattern As String
 
 
             strFolderName = Me.TB_FileOrFolder.Text
@@ -567,8 +561,7 @@ Public Class frmExport
 
             objfrmSaveAsDlg.Directory = strFolderName
 
-            strSearchPattern = "*.csv"
-            objfrmSaveAsDlg.FileFilter.FileSearchPattern = strSearchPattern
+            objfrmSaveAsDlg.FileFilter.FileSearchPattern = "*.csv"
 
 
             objfrmSaveAsDlg.Show()
@@ -581,7 +574,6 @@ Public Class frmExport
             Dim strFolderName As String
             Dim dirFolder As System.IO.DirectoryInfo
             Dim intPos As Integer
-            Dim strSearchPattern As String
 
 
             strFolderName = Me.TB_FileOrFolder.Text
@@ -605,8 +597,7 @@ Public Class frmExport
 
             objfrmSaveAsDlg.Directory = strFolderName
 
-            strSearchPattern = "*.vcf"
-            objfrmSaveAsDlg.FileFilter.FileSearchPattern = strSearchPattern
+            objfrmSaveAsDlg.FileFilter.FileSearchPattern = "*.vcf"
 
 
             objfrmSaveAsDlg.Show()
@@ -756,7 +747,7 @@ Public Class frmExport
     Private Sub SaveAsDlg_done(ByVal result As Pronto.StandardDialogs.SaveAsDlg.enButton, ByVal fullname As String) Handles objfrmSaveAsDlg.done
         Dim strMsg As String
         Dim strFilenameWithoutExtension As String
-        Dim boPathHasMediaName As Boolean
+        Dim boPathHasInvalidChars As Boolean
         Dim strFileExt As String
 
         Try
@@ -766,8 +757,6 @@ Public Class frmExport
             If m_IsSaveContactDatabaseAs = True Then
                 Try
                     If result = SaveAsDlg.enButton.OK Then
-                        strMsg = ""
-
                         ' strFileOrPath contains a valid vcf filename
                         strFileExt = System.IO.Path.GetExtension(fullname).ToLower
                         ' Any extension other than .vcf, .xml or .bin is replaced, e.g.
@@ -784,9 +773,9 @@ Public Class frmExport
                         Write_Export_Settings()
 
                         ' strFileOrPath contains a valid filename
-                        boPathHasMediaName = False
-                        strFilenameWithoutExtension = clsContactUtility.GetFileNameWithoutExtensionFromPath(fullname, boPathHasMediaName)
-                        If (boPathHasMediaName = True) Then
+                        boPathHasInvalidChars = False
+                        strFilenameWithoutExtension = clsContactUtility.GetFileNameWithoutExtensionFromPath(fullname, boPathHasInvalidChars)
+                        If (boPathHasInvalidChars = True) Then
                             strMsg = objExport_Strings.Msg_PathHasInvalidChars
                             clsContactUtility.ReplaceDollar(strMsg, fullname)
                             MsgBox.Show(strMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.Bt2, AddressOf InfoCheckEntryError_SaveContactDatabaseAs_done)
@@ -842,16 +831,16 @@ Public Class frmExport
     ''' <summary>
     ''' Only the field for the given type changes, and then the whole settings object is written.
     ''' </summary>
-    Private Sub Write_Export_Settings(ByVal objenImportExportTyp As clsContactDefines.enImportExportTyp, ByVal strVal As String)
+    Private Sub Write_Export_Settings(ByVal enExportTyp As clsContactDefines.enImportExportTyp, ByVal strFileOrFolder As String)
         Try
-            If objenImportExportTyp = clsContactDefines.enImportExportTyp.ImportExportTyp_AllVCardFilesInFolder Then
-                objclsExport_Settings.txt_LastExportVCardFolder = strVal
+            If enExportTyp = clsContactDefines.enImportExportTyp.ImportExportTyp_AllVCardFilesInFolder Then
+                objclsExport_Settings.txt_LastExportVCardFolder = strFileOrFolder
             End If
-            If objenImportExportTyp = clsContactDefines.enImportExportTyp.ImportExportTyp_VCardFileWithOneOrManyVCards Then
-                objclsExport_Settings.txt_LastExportVCardFile = strVal
+            If enExportTyp = clsContactDefines.enImportExportTyp.ImportExportTyp_VCardFileWithOneOrManyVCards Then
+                objclsExport_Settings.txt_LastExportVCardFile = strFileOrFolder
             End If
-            If objenImportExportTyp = clsContactDefines.enImportExportTyp.ImportExportTyp_CSVFile Then
-                objclsExport_Settings.txt_LastExportCSVFile = strVal
+            If enExportTyp = clsContactDefines.enImportExportTyp.ImportExportTyp_CSVFile Then
+                objclsExport_Settings.txt_LastExportCSVFile = strFileOrFolder
             End If
             Write_Export_Settings()
         Catch ex As Exception

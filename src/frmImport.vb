@@ -205,12 +205,8 @@ Public Class frmImport
         Dim _StrFileOrFolderName As String
         Dim _StrMsg As String
 
-        Dim _StrFileExtension As String
-
         Try
             _StrFileOrFolderName = TB_FileOrFolder.Text
-            _StrMsg = ""
-            _StrFileExtension = ""
 
             ' ------------ check import folder name --------------
             If _StrFileOrFolderName.Length = 0 Then
@@ -229,10 +225,9 @@ Public Class frmImport
                     Return False
                 Else
                     'check .vcf ending
-                    _StrFileExtension = _StrFileOrFolderName.ToLower
                     ' The name is lowered first, so ".VCF" passes too. Existence is checked before
                     ' the extension, so a missing file reports "does not exist" first.
-                    If _StrFileExtension.EndsWith(".vcf") = False Then
+                    If _StrFileOrFolderName.ToLower.EndsWith(".vcf") = False Then
                         _StrMsg = objImport_Strings.Msg_NoVCFFileExtension
                         clsContactUtility.ReplaceDollar(_StrMsg, _StrFileOrFolderName)
                         MsgBox.Show(_StrMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.DefaultBt1, AddressOf InfoCheckEntryError_done)
@@ -256,9 +251,9 @@ Public Class frmImport
                     End If
 
                     'folder contains no subfolder
-                    Dim _DirInfo() As String = IO.Directory.GetDirectories(_StrFileOrFolderName)  'get directories
+                    Dim _SubDirs() As String = IO.Directory.GetDirectories(_StrFileOrFolderName)  'get directories
                     ' Any subfolder rejects the folder, even when it also holds .vcf files.
-                    If _DirInfo.Length > 0 Then
+                    If _SubDirs.Length > 0 Then
                         _StrMsg = objImport_Strings.Msg_DirectoryWithSubdirectory
                         clsContactUtility.ReplaceDollar(_StrMsg, _StrFileOrFolderName)
                         MsgBox.Show(_StrMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.DefaultBt1, AddressOf InfoCheckEntryError_done)
@@ -266,11 +261,11 @@ Public Class frmImport
                     End If
 
                     ' folder not empty
-                    Dim _VCFFileInfo() As String = IO.Directory.GetFiles(_StrFileOrFolderName, "*.VCF") ' get vcf files
-                    Dim _FileInfo() As String = IO.Directory.GetFiles(_StrFileOrFolderName)  'get files
+                    Dim _VCFFiles() As String = IO.Directory.GetFiles(_StrFileOrFolderName, "*.VCF") ' get vcf files
+                    Dim _AllFiles() As String = IO.Directory.GetFiles(_StrFileOrFolderName)  'get files
                     ' Checked before the count comparison, because with no files both counts are 0
                     ' and that test alone would pass.
-                    If _FileInfo.Length = 0 Then
+                    If _AllFiles.Length = 0 Then
                         _StrMsg = objImport_Strings.Msg_DirectoryEmpty
                         clsContactUtility.ReplaceDollar(_StrMsg, _StrFileOrFolderName)
                         MsgBox.Show(_StrMsg, MsgBox.enButtons.OK, MsgBox.enDefaultBt.DefaultBt1, AddressOf InfoCheckEntryError_done)
@@ -278,7 +273,7 @@ Public Class frmImport
                     End If
 
                     ' folder contains only *.vcf files
-                    If _FileInfo.Length > _VCFFileInfo.Length Then
+                    If _AllFiles.Length > _VCFFiles.Length Then
                         ' Counting all files against the pattern matches finds other files. For
                         ' example, 5 files with 4 matching "*.VCF" means one other file, so the
                         ' folder is rejected.
@@ -332,9 +327,8 @@ Public Class frmImport
     ' -------------------------------------------------------------------------------- 
     Private Sub OnBrowseFile()
 
-        Dim _Diinfo As DirectoryInfo
+        Dim _DirInfo As DirectoryInfo
         Dim _StrCurDirName As String
-        Dim _StrDefaultSearchPattern As String
         Dim _DexLastDir As Integer
         Try
 
@@ -349,8 +343,8 @@ Public Class frmImport
                     ' Card", then "". DirectoryInfo("") throws, which is caught, and with no
                     ' separator left the loop ends at "\". Each pass shortens the string, so the
                     ' loop always ends.
-                    _Diinfo = New DirectoryInfo(_StrCurDirName)
-                    If _Diinfo.Exists = True Then
+                    _DirInfo = New DirectoryInfo(_StrCurDirName)
+                    If _DirInfo.Exists = True Then
                         Exit While
                     End If
                 Catch ex As Exception
@@ -370,8 +364,7 @@ Public Class frmImport
             End While
 
             objfrmOpenFileDlg.Directory = _StrCurDirName
-            _StrDefaultSearchPattern = "*.vcf"
-            objfrmOpenFileDlg.FileFilter.FileSearchPattern = _StrDefaultSearchPattern
+            objfrmOpenFileDlg.FileFilter.FileSearchPattern = "*.vcf"
 
             ' The chosen file arrives through frmOpenFile_done, which fills the text box only on
             ' OK.
@@ -388,7 +381,7 @@ Public Class frmImport
     ' -------------------------------------------------------------------------------- 
     Private Sub OnBrowseFolder()
 
-        Dim _Diinfo As DirectoryInfo
+        Dim _DirInfo As DirectoryInfo
         Dim _StrCurDirName As String
         Dim _DexLastDir As Integer
         Try
@@ -400,8 +393,8 @@ Public Class frmImport
                 Try
                     ' Same walk up to an existing directory as in OnBrowseFile, falling back to
                     ' "\" when no part of the path exists.
-                    _Diinfo = New DirectoryInfo(_StrCurDirName)
-                    If _Diinfo.Exists = True Then
+                    _DirInfo = New DirectoryInfo(_StrCurDirName)
+                    If _DirInfo.Exists = True Then
                         Exit While
                     End If
                 Catch ex As Exception
@@ -522,17 +515,17 @@ Public Class frmImport
     ' --------------------------------------------------------------------------------  
     '   write user settings for import in xml-file
     ' -------------------------------------------------------------------------------- 
-    Private Sub Write_Import_Settings(ByVal objenImportExportTyp As ClsContactDefines.enImportExportTyp, _
-                                      ByVal strVal As String)
+    Private Sub Write_Import_Settings(ByVal enImportTyp As ClsContactDefines.enImportExportTyp, _
+                                      ByVal strFileOrFolder As String)
         Try
             ' Only the path for the current mode is updated. The other keeps its earlier value,
             ' and both are written back together.
-            If objenImportExportTyp = ClsContactDefines.enImportExportTyp.ImportExportTyp_AllVCardFilesInFolder Then
-                objclsImport_Settings.txt_LastImportVCardFolder = strVal
+            If enImportTyp = ClsContactDefines.enImportExportTyp.ImportExportTyp_AllVCardFilesInFolder Then
+                objclsImport_Settings.txt_LastImportVCardFolder = strFileOrFolder
             End If
 
-            If objenImportExportTyp = ClsContactDefines.enImportExportTyp.ImportExportTyp_VCardFileWithOneOrManyVCards Then
-                objclsImport_Settings.txt_LastImportVCardFile = strVal
+            If enImportTyp = ClsContactDefines.enImportExportTyp.ImportExportTyp_VCardFileWithOneOrManyVCards Then
+                objclsImport_Settings.txt_LastImportVCardFile = strFileOrFolder
             End If
 
             FormReader.WriteUserData(objclsImport_Settings, "CONTACTUSER.XML", _
