@@ -10,8 +10,7 @@ Public Class clsEmailAddresses
     Overloads Sub Add(ByVal pEmailAddressFieldNumber As Integer, ByVal pEmailAddressFieldValue As String)
         'only adds field if it has any data
         If pEmailAddressFieldValue.Trim.Length > 0 Then
-            Dim EmailAddress As New clsEmailAddress(pEmailAddressFieldNumber, pEmailAddressFieldValue)
-            Me.Add(EmailAddress)
+            Me.Add(New clsEmailAddress(pEmailAddressFieldNumber, pEmailAddressFieldValue))
         End If
     End Sub
 

@@ -10,8 +10,7 @@ Public Class clsPhoneNumbers
     Overloads Sub Add(ByVal pPhoneNumberFieldNumber As Integer, ByVal pPhoneNumberFieldValue As String)
         'only adds field if it has any data
         If pPhoneNumberFieldValue.Trim.Length > 0 Then
-            Dim PhoneNumber As New clsPhoneNumber(pPhoneNumberFieldNumber, pPhoneNumberFieldValue)
-            Me.Add(PhoneNumber)
+            Me.Add(New clsPhoneNumber(pPhoneNumberFieldNumber, pPhoneNumberFieldValue))
 
         End If
     End Sub
