@@ -181,10 +181,8 @@ Public Class clsContactHelper
 
     ''' <summary>The detail mask's fields for speech; each field is announced as it is taken.</summary>
     Public Function DetailLine(ByVal C As Contact, ByVal Mode As Integer) As String
-        Dim FieldNumber As Integer
         For Each n As Integer In MaskFields(DisplayDetailFields)
-            FieldNumber = n
-            RaiseEvent NewDisplayDetailBrailleField(FieldNumber)
+            RaiseEvent NewDisplayDetailBrailleField(n)
         Next
         Return MaskLine(C, DisplayDetailFields, Mode)
     End Function

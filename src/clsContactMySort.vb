@@ -201,23 +201,16 @@ Public Class clsContactMySort
     ''' refilled with InsertMySortData before FinishMySort for the index to match the collection.
     ''' </summary>
     Public Sub StartMySort(ByVal intContactsCount As Integer)
-        Dim intCount As Integer = 0
-        Dim objNewItem As clsSortData
-
         If intContactsCount = 0 Then
             Me.ClearMySort()
         End If
-        intCount = Me.CountEntry
 
         If intContactsCount > Me.CountEntry Then
             For i As Integer = 1 To intContactsCount - Me.CountEntry
-                objNewItem = New clsSortData
-                MyBase.Add(objNewItem)
-                intCount = Me.CountEntry
+                MyBase.Add(New clsSortData)
             Next
         ElseIf intContactsCount < Me.CountEntry Then
             MyBase.RemoveRange(intContactsCount, Me.CountEntry - intContactsCount)
-            intCount = Me.CountEntry
         End If
     End Sub
 

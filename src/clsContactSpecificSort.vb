@@ -31,10 +31,10 @@ Public Class clsContactSpecificSort
 
         Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
             If TypeOf obj Is clsSortData Then
-                Dim clsSortDatapara As clsSortData = CType(obj, clsSortData)
+                Dim objOther As clsSortData = CType(obj, clsSortData)
                 ' Compares the strings, not numbers. The values are zero-padded to three digits so
                 ' that text order matches numeric order.
-                Return m_strSortValue.CompareTo(clsSortDatapara.m_strSortValue)
+                Return m_strSortValue.CompareTo(objOther.m_strSortValue)
             Else
                 Throw New ArgumentException("object is not a clsSortData")
             End If
@@ -156,8 +156,7 @@ Public Class clsContactSpecificSort
     End Sub
 
     Public Function InsertSpecificSortData(ByVal intDBCollectionIndex As Integer, ByVal intItemID As Integer, ByVal strSortValue As String) As Boolean
-        Dim clsSortMyData As New clsSortData(intDBCollectionIndex, intItemID, strSortValue)
-        Add(clsSortMyData)
+        Add(New clsSortData(intDBCollectionIndex, intItemID, strSortValue))
         Return True
     End Function
 
@@ -215,17 +214,14 @@ Public Class clsContactSpecificSort
         Try
             ' PoomMinDate always last
             If MonthAndDay.Equals(PoomMinDate) = True Then
-                intMonthAndDayDiff = cPOOMMINDATEMARK
-                Return intMonthAndDayDiff.ToString
+                Return cPOOMMINDATEMARK.ToString
             End If
-            Dim clsDateToday As Date
-            Dim clsDateDiff As TimeSpan
-            clsDateToday = Date.Today
+            Dim dateToday As Date
+            dateToday = Date.Today
             ' Moves today into the birthday's year so the subtraction gives only the day-of-year
             ' gap. For example, today 1 March and birthday 5 March give 4, returned as "004".
-            clsDateToday = clsDateToday.AddYears(MonthAndDay.Year - clsDateToday.Year)
-            clsDateDiff = MonthAndDay.Subtract(clsDateToday)
-            intMonthAndDayDiff = clsDateDiff.Days
+            dateToday = dateToday.AddYears(MonthAndDay.Year - dateToday.Year)
+            intMonthAndDayDiff = MonthAndDay.Subtract(dateToday).Days
             ' A birthday already passed this year gives a negative gap. Adding 400 keeps the value
             ' at three digits and below 999; for example, 10 days ago becomes 390.
             If intMonthAndDayDiff < 0 Then
@@ -276,17 +272,17 @@ Public Class clsContactSpecificSort
     ''' </summary>
     Private Function GetCurrentMonthAndDay() As String
         Dim strToday As String
-        Dim clsDateToday As Date
+        Dim dateToday As Date
         strToday = ""
-        clsDateToday = Date.Today
-        If clsDateToday.Month < 10 Then
+        dateToday = Date.Today
+        If dateToday.Month < 10 Then
             strToday = "0"
         End If
-        strToday = strToday & clsDateToday.Month.ToString
-        If clsDateToday.Day < 10 Then
+        strToday = strToday & dateToday.Month.ToString
+        If dateToday.Day < 10 Then
             strToday = strToday & "0"
         End If
-        strToday = strToday & clsDateToday.Day.ToString
+        strToday = strToday & dateToday.Day.ToString
         Return strToday
     End Function
 
