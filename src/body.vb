@@ -23,7 +23,6 @@ Module body
 
         Dim codepage As System.Text.Encoding
         codepage = System.Text.Encoding.GetEncoding(1252)
-        ReDim l_Ink(loc_rtf.Length)
         l_Ink = codepage.GetBytes(loc_rtf)
         ' Code page 1252 gives one byte per character, so index Length is one past the text and
         ' holds the terminating zero.
@@ -33,13 +32,11 @@ Module body
     End Function
 
     Public Function get_str(ByVal b() As Byte) As String
-        Dim str As String
         Dim codepage As System.Text.Encoding
         codepage = System.Text.Encoding.GetEncoding(1252)
 
         ' Every byte is decoded, so a terminating zero byte comes back as a Chr(0) character.
-        str = codepage.GetString(b, 0, b.GetLength(0))
-        Return str
+        Return codepage.GetString(b, 0, b.GetLength(0))
     End Function
 
     ''' <summary>
@@ -55,8 +52,6 @@ Module body
 
         ' Escaped spaces are replaced first.
         rtf_str = rtf_str.Replace("\'20", " ")
-        nLevel = 0
-        nParsState = 0
         For Each c In rtf_str
             ' "\\", "\{" and "\}" stand for the character itself.
             If nParsState = 1 AndAlso cTag = "" AndAlso "\{}".Contains(c) Then

@@ -19,17 +19,17 @@ Public Class clsContactUtility
     ''' are never cut.
     ''' </summary>
     Public Shared Function GetNumberAsStringWithLeadingNull(ByVal Number As Integer, ByVal Length As Integer) As String
-        Dim strSmart As String = ""
+        Dim strNumber As String = ""
         Try
-            strSmart = Number.ToString
+            strNumber = Number.ToString
 
-            Do While strSmart.Length < Length
-                strSmart = "0" & strSmart
+            Do While strNumber.Length < Length
+                strNumber = "0" & strNumber
             Loop
         Catch ex As Exception
         End Try
 
-        Return (strSmart)
+        Return (strNumber)
     End Function
     ''' <summary>
     ''' Any exception, such as a malformed path, is reported as "does not exist".
@@ -94,12 +94,12 @@ Public Class clsContactUtility
     ''' Any exception gives False.
     ''' </summary>
     Public Shared Function HasFileExtensionFromPath(ByVal strPath As String) As Boolean
-        Dim bo As Boolean = False
+        Dim boHasExtension As Boolean = False
         Try
-            bo = System.IO.Path.HasExtension(strPath)
+            boHasExtension = System.IO.Path.HasExtension(strPath)
         Catch ex As Exception
         End Try
-        Return bo
+        Return boHasExtension
 
     End Function
 

@@ -32,8 +32,6 @@ Public Class clsDataRecordContactPOOMManager
 
 #Region "ContactsTemp array and properties"
     Public Shared Function ContactTempAddNew() As clsDataRecordContact
-        ContactTempAddNew = Nothing
-
         Dim nContact As clsDataRecordContact
 
         nContact = New clsDataRecordContact
@@ -65,15 +63,14 @@ Public Class clsDataRecordContactPOOMManager
     Public Shared Sub ContactsTemp_AddCurrentPoomItem(ByVal ContactTemp As Contact)
         If ReferenceEquals(ContactTemp, Nothing) Then Exit Sub
 
-        Dim objContactNew As New Date
-        objContactNew = New Date
+        Dim emptyDate As New Date
 
         Dim objItemTemp As clsDataRecordContact = ContactTempAddNew()
         With objItemTemp
 
             ' The default Date value means no date is set, and it is stored as an empty string;
             ' the reverse step skips empty strings.
-            If ContactTemp.Anniversary = objContactNew Then
+            If ContactTemp.Anniversary = emptyDate Then
 
                 .AnniversaryInternString = ""
 
@@ -88,7 +85,7 @@ Public Class clsDataRecordContactPOOMManager
             .AssistantName = ContactTemp.AssistantName
             .AssistantTelephoneNumber = ContactTemp.AssistantTelephoneNumber
 
-            If ContactTemp.Birthday = objContactNew Then
+            If ContactTemp.Birthday = emptyDate Then
 
                 .BirthdayInternString = ""
 
@@ -170,8 +167,7 @@ Public Class clsDataRecordContactPOOMManager
     Public Shared Sub FillCurrentPoomItemsWithDataRecordContact(ByVal intaryLiContactsAllIndex As Integer, ByRef ContactTemp As Contact)
         Try
 
-            Dim objContactNew As New Date
-            objContactNew = New Date
+            Dim emptyDate As New Date
 
             ' Indexes past the end are ignored here. A negative index throws and is swallowed by
             ' the outer catch.
@@ -253,8 +249,7 @@ Public Class clsDataRecordContactPOOMManager
                 ' An empty or unparsable address makes New Uri throw, and this catch keeps the
                 ' contact's existing web page, so an empty record never clears it.
                 Try
-                    Dim objWebPage As New Uri(CheckWebPageString(.WebPage))
-                    ContactTemp.WebPage = objWebPage
+                    ContactTemp.WebPage = New Uri(CheckWebPageString(.WebPage))
                 Catch ex As System.Exception
 
                 End Try
@@ -276,8 +271,6 @@ Public Class clsDataRecordContactPOOMManager
         Dim strFinal As String
 
         Try
-
-            CheckWebPageString = ""
 
             If strWebPage.Length = 0 Then
                 CheckWebPageString = strWebPage

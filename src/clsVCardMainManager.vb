@@ -37,11 +37,11 @@ Public Class clsVCardMainManager
     End Sub
 
     ''' <summary>
-    ''' Despite the parameter name, this takes the path of one .vcf file, which may hold one or many
+    ''' This takes the path of one .vcf file, which may hold one or many
     ''' cards. Each card adds a new temporary contact; existing temporary contacts are not cleared
     ''' here, that is left to the callers.
     ''' </summary>
-    Shared Sub LoadVCradOrMultiVCardFile(ByVal strFolderpath As String)
+    Shared Sub LoadVCradOrMultiVCardFile(ByVal strFilePath As String)
         Try
             'List to hold all vCards that are read in from disk
             Dim livCards As New List(Of vCard)
@@ -49,7 +49,7 @@ Public Class clsVCardMainManager
             ' create the reader as stream
             Dim reader As vCardReader = New vCardStandardReader()
             'Open a StreamReader to the .vcf file.
-            Dim tr As TextReader = New StreamReader(strFolderpath)
+            Dim tr As TextReader = New StreamReader(strFilePath)
             'Read the .vcf file.
             reader.ReadInto(livCards, tr)
 
@@ -84,11 +84,11 @@ Public Class clsVCardMainManager
     End Sub
 
     'single file is just called for one file; clear all existing temporary contacts before loading additional file contacts
-    Shared Sub LoadOneVCradOrMultiVCardFile(ByVal strFolderpath As String)
+    Shared Sub LoadOneVCradOrMultiVCardFile(ByVal strFilePath As String)
         Try
             'clear temporary contacts before loading the next file to read the file contents
             clsDataRecordContactPOOMManager.ContactTempDeleteAll()
-            LoadVCradOrMultiVCardFile(strFolderpath)
+            LoadVCradOrMultiVCardFile(strFilePath)
         Catch ex As Exception
 
         End Try
@@ -258,12 +258,10 @@ Public Class clsVCardMainManager
             writer.EmbedLocalImages = True
             writer.Options = vCardStandardWriterOptions.IgnoreCommas
 
-            Dim intCount As Integer = 0
             Dim objResultvCard As vCard
             For Each objResultvCard In aryLivCards
                 ' serialize each card into the writer stream
                 writer.Write(objResultvCard, w)
-                intCount = intCount + 1
             Next
 
             w.Flush()
@@ -546,8 +544,7 @@ Public Class clsVCardMainManager
                     If .AnniversaryInternString.Length > 0 Then
                         ' A string that does not match yyyyMMdd throws here and the anniversary is
                         ' left off the card.
-                        Dim time_started As DateTime = DateTime.ParseExact(.AnniversaryInternString, C_DATE_FORMAT_YYYYMMDD, System.Globalization.CultureInfo.InvariantCulture)
-                        objVCardPara.Anniversary = time_started
+                        objVCardPara.Anniversary = DateTime.ParseExact(.AnniversaryInternString, C_DATE_FORMAT_YYYYMMDD, System.Globalization.CultureInfo.InvariantCulture)
                     End If
                 Catch exep_AnniversaryInternString As Exception
                 End Try
@@ -561,8 +558,7 @@ Public Class clsVCardMainManager
 
                 Try
                     If .BirthdayInternString.Length > 0 Then
-                        Dim time_started As DateTime = DateTime.ParseExact(.BirthdayInternString, C_DATE_FORMAT_YYYYMMDD, System.Globalization.CultureInfo.InvariantCulture)
-                        objVCardPara.BirthDate = time_started
+                        objVCardPara.BirthDate = DateTime.ParseExact(.BirthdayInternString, C_DATE_FORMAT_YYYYMMDD, System.Globalization.CultureInfo.InvariantCulture)
                     End If
                 Catch exep_BirthdayInternString As Exception
                 End Try

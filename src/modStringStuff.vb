@@ -16,23 +16,20 @@ Module modStringStuff
         '  Returns first Token out of S (Tokens delimited by a *one* char delim D )
         ' cuts token and delim out of S
         Dim Ch As String
-        Dim FT As String
-        Dim N As String
-        FT = ""
-        N = ""
+        Dim Token As String
+        Token = ""
         Do While S.Length > 0
             Ch = Mid(S, 1, 1)
             S = Mid(S, 2)
             If D = Ch Then
-                If N.Length > 0 Then
-                    FT = N
+                If Token.Length > 0 Then
                     Exit Do
                 End If
             Else
-                N = N & Ch
+                Token = Token & Ch
             End If
         Loop
-        FirstToken = N
+        FirstToken = Token
     End Function
     Public Function FirstWord(ByVal S As String) As String
         Dim I As Integer
