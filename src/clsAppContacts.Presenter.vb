@@ -22,7 +22,7 @@ Partial Public Class clsAppContacts
 
                 If boDeleteWebPageEntry Or boDeleteAnniversaryEntry Or boDeleteBirthdayEntry Then
                     ' Errors here are swallowed so the main Update below still runs.
-                    TheclsContactHelper.ManageUpateWithDeleteSpecialEntry(boDeleteWebPageEntry, boDeleteAnniversaryEntry, boDeleteBirthdayEntry)
+                    TheclsContactHelper.ManageUpdateWithDeleteSpecialEntry(boDeleteWebPageEntry, boDeleteAnniversaryEntry, boDeleteBirthdayEntry)
                 End If
 
             Catch ex As Exception
@@ -89,7 +89,7 @@ Partial Public Class clsAppContacts
             Try
 
                 If boDeleteWebPageEntry Or boDeleteAnniversaryEntry Or boDeleteBirthdayEntry Then
-                    TheclsContactHelper.ManageUpateWithDeleteSpecialEntry(boDeleteWebPageEntry, boDeleteAnniversaryEntry, boDeleteBirthdayEntry)
+                    TheclsContactHelper.ManageUpdateWithDeleteSpecialEntry(boDeleteWebPageEntry, boDeleteAnniversaryEntry, boDeleteBirthdayEntry)
                     ' Deleting special entries always forces a full resort.
                     intUpdateOrInsert = 0
                 End If

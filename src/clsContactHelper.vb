@@ -75,7 +75,7 @@ Public Class clsContactHelper
         TheContact.Update()
     End Sub
 
-    Public Sub ManageUpateWithDeleteSpecialEntry(ByVal boDeleteWebPageEntry As Boolean, ByVal boDeleteAnniversaryEntry As Boolean, ByVal boDeleteBirthdayEntry As Boolean)
+    Public Sub ManageUpdateWithDeleteSpecialEntry(ByVal boDeleteWebPageEntry As Boolean, ByVal boDeleteAnniversaryEntry As Boolean, ByVal boDeleteBirthdayEntry As Boolean)
         If boDeleteWebPageEntry Then TheContact.WebPage = Nothing
         If boDeleteAnniversaryEntry Then TheContact.Anniversary = PoomMinDate
         If boDeleteBirthdayEntry Then TheContact.Birthday = PoomMinDate

@@ -25,7 +25,7 @@ Public Class clsContactMySort
 
         Private m_intDBCollectionIndex As Integer
         Private m_intItemID As Integer
-        Private m_intSortValueTyp As ConactFieldDataTyp
+        Private m_intSortValueTyp As ContactFieldDataTyp
         Private m_strSortValue As String
         Private m_intSortValue As Integer
         Private m_dateSortValue As Date
@@ -42,21 +42,21 @@ Public Class clsContactMySort
             m_intDBCollectionIndex = intDBCollectionIndex
             m_intItemID = intItemID
             m_strSortValue = strSortValue
-            m_intSortValueTyp = ConactFieldDataTyp.DataTyp_String
+            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_String
         End Sub
 
         Public Sub New(ByVal intDBCollectionIndex As Integer, ByVal intItemID As Integer, ByVal intSortValue As Integer)
             m_intDBCollectionIndex = intDBCollectionIndex
             m_intItemID = intItemID
             m_intSortValue = intSortValue
-            m_intSortValueTyp = ConactFieldDataTyp.DataTyp_int
+            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_int
         End Sub
 
         Public Sub New(ByVal intDBCollectionIndex As Integer, ByVal intItemID As Integer, ByVal dateSortValue As Date)
             m_intDBCollectionIndex = intDBCollectionIndex
             m_intItemID = intItemID
             m_dateSortValue = dateSortValue
-            m_intSortValueTyp = ConactFieldDataTyp.DataTyp_Date
+            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_Date
         End Sub
 
         ''' <summary>
@@ -70,12 +70,12 @@ Public Class clsContactMySort
                 Dim objCheckObject As clsSortData
                 objCheckObject = DirectCast(obj, clsSortData)
                 Select Case m_intSortValueTyp
-                    Case ConactFieldDataTyp.DataTyp_String
+                    Case ContactFieldDataTyp.DataTyp_String
                         ' String.CompareTo is culture-sensitive, not ordinal.
                         Return Me.m_strSortValue.CompareTo(objCheckObject.m_strSortValue)
-                    Case ConactFieldDataTyp.DataTyp_int
+                    Case ContactFieldDataTyp.DataTyp_int
                         Return Me.m_intSortValue.CompareTo(objCheckObject.m_intSortValue)
-                    Case ConactFieldDataTyp.DataTyp_Date
+                    Case ContactFieldDataTyp.DataTyp_Date
                         Return Me.m_dateSortValue.CompareTo(objCheckObject.m_dateSortValue)
                 End Select
             End If
@@ -93,7 +93,7 @@ Public Class clsContactMySort
         ''' </summary>
         Public Sub SetSortValueString(ByRef strValue As String)
             m_strSortValue = strValue
-            m_intSortValueTyp = ConactFieldDataTyp.DataTyp_String
+            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_String
         End Sub
 
         Public Property SortValueINTEGER() As Integer
@@ -102,7 +102,7 @@ Public Class clsContactMySort
             End Get
             Set(ByVal value As Integer)
                 m_intSortValue = value
-                m_intSortValueTyp = ConactFieldDataTyp.DataTyp_int
+                m_intSortValueTyp = ContactFieldDataTyp.DataTyp_int
             End Set
         End Property
 
@@ -112,7 +112,7 @@ Public Class clsContactMySort
             End Get
             Set(ByVal value As Date)
                 m_dateSortValue = value
-                m_intSortValueTyp = ConactFieldDataTyp.DataTyp_Date
+                m_intSortValueTyp = ContactFieldDataTyp.DataTyp_Date
             End Set
         End Property
 

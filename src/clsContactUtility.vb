@@ -18,7 +18,7 @@ Public Class clsContactUtility
     ''' Pads with leading zeros to at least Length characters, so (7, 3) gives "007". Longer numbers
     ''' are never cut.
     ''' </summary>
-    Public Shared Function GetNumberAsStringWithLeadingNull(ByVal Number As Integer, ByVal Length As Integer) As String
+    Public Shared Function GetNumberAsStringWithLeadingZeros(ByVal Number As Integer, ByVal Length As Integer) As String
         Dim strNumber As String = ""
         Try
             strNumber = Number.ToString

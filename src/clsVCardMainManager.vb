@@ -13,7 +13,7 @@ Public Class clsVCardMainManager
     ''' so both must be the same character for a round trip. A category that itself contains ";"
     ''' comes back as two categories.
     ''' </summary>
-    Public Const C_CATEGORIES_SEPERATOR As String = ";"
+    Public Const C_CATEGORIES_SEPARATOR As String = ";"
     Public Shared m_arrayCategoriesSplitChars() As Char = New Char() {";"c}
 
     Public Const C_VCARD_FILE_EXT As String = ".VCF"
@@ -41,7 +41,7 @@ Public Class clsVCardMainManager
     ''' cards. Each card adds a new temporary contact; existing temporary contacts are not cleared
     ''' here, that is left to the callers.
     ''' </summary>
-    Shared Sub LoadVCradOrMultiVCardFile(ByVal strFilePath As String)
+    Shared Sub LoadVCardOrMultiVCardFile(ByVal strFilePath As String)
         Try
             'List to hold all vCards that are read in from disk
             Dim livCards As New List(Of vCard)
@@ -84,11 +84,11 @@ Public Class clsVCardMainManager
     End Sub
 
     'single file is just called for one file; clear all existing temporary contacts before loading additional file contacts
-    Shared Sub LoadOneVCradOrMultiVCardFile(ByVal strFilePath As String)
+    Shared Sub LoadOneVCardOrMultiVCardFile(ByVal strFilePath As String)
         Try
             'clear temporary contacts before loading the next file to read the file contents
             clsDataRecordContactPOOMManager.ContactTempDeleteAll()
-            LoadVCradOrMultiVCardFile(strFilePath)
+            LoadVCardOrMultiVCardFile(strFilePath)
         Catch ex As Exception
 
         End Try
@@ -115,7 +115,7 @@ Public Class clsVCardMainManager
             Dim strFilePathRuns As String
             For Each strFilePathRuns In filePaths
                 ' Each file catches its own errors, so one unreadable file does not stop the rest.
-                LoadVCradOrMultiVCardFile(strFilePathRuns)
+                LoadVCardOrMultiVCardFile(strFilePathRuns)
             Next
         Catch ex As Exception
 
@@ -225,7 +225,7 @@ Public Class clsVCardMainManager
                 DataRecordContactToVCard(objResultRecordContactRunns, objResultvCard)
 
                 intContactsRunCount = intContactsRunCount + 1
-                strFileNumber = clsContactUtility.GetNumberAsStringWithLeadingNull(intContactsRunCount, intContactNumberLoopLength)
+                strFileNumber = clsContactUtility.GetNumberAsStringWithLeadingZeros(intContactsRunCount, intContactNumberLoopLength)
                 ' strFileExtTyp is appended as given, so it must include the dot, as
                 ' C_VCARD_FILE_EXT does. An existing file with the same number and name is
                 ' overwritten.
@@ -503,7 +503,7 @@ Public Class clsVCardMainManager
             End With
             ' Runs after all fields are mapped because it reads the LastName, FirstName and
             ' CompanyName just set.
-            ManageUpateSpecialEntryFileAs(objDataRecordContactPara)
+            ManageUpdateSpecialEntryFileAs(objDataRecordContactPara)
         Catch exep As Exception
 
         End Try
@@ -514,7 +514,7 @@ Public Class clsVCardMainManager
     ''' name, otherwise the company name. A first name without a last name is ignored, e.g. LastName
     ''' "Doe" and FirstName "Jane" give "Doe, Jane".
     ''' </summary>
-    Shared Sub ManageUpateSpecialEntryFileAs(ByRef objDataRecordContactPara As clsDataRecordContact)
+    Shared Sub ManageUpdateSpecialEntryFileAs(ByRef objDataRecordContactPara As clsDataRecordContact)
         Try
             Dim strFileAs As String = ""
             If objDataRecordContactPara.LastName.Length > 0 Then

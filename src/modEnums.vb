@@ -12,7 +12,7 @@ Public Enum SearchDirection
     SearchForward
     SearchBackwards
 End Enum
-Public Enum ConactFieldDataTyp
+Public Enum ContactFieldDataTyp
     DataTyp_String
     DataTyp_int
     DataTyp_Date
