@@ -25,7 +25,7 @@ Public Class clsContactMySort
 
         Private m_intDBCollectionIndex As Integer
         Private m_intItemID As Integer
-        Private m_intSortValueTyp As ContactFieldDataTyp
+        Private m_enSortValueTyp As ContactFieldDataTyp
         Private m_strSortValue As String
         Private m_intSortValue As Integer
         Private m_dateSortValue As Date
@@ -42,21 +42,21 @@ Public Class clsContactMySort
             m_intDBCollectionIndex = intDBCollectionIndex
             m_intItemID = intItemID
             m_strSortValue = strSortValue
-            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_String
+            m_enSortValueTyp = ContactFieldDataTyp.DataTyp_String
         End Sub
 
         Public Sub New(ByVal intDBCollectionIndex As Integer, ByVal intItemID As Integer, ByVal intSortValue As Integer)
             m_intDBCollectionIndex = intDBCollectionIndex
             m_intItemID = intItemID
             m_intSortValue = intSortValue
-            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_int
+            m_enSortValueTyp = ContactFieldDataTyp.DataTyp_int
         End Sub
 
         Public Sub New(ByVal intDBCollectionIndex As Integer, ByVal intItemID As Integer, ByVal dateSortValue As Date)
             m_intDBCollectionIndex = intDBCollectionIndex
             m_intItemID = intItemID
             m_dateSortValue = dateSortValue
-            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_Date
+            m_enSortValueTyp = ContactFieldDataTyp.DataTyp_Date
         End Sub
 
         ''' <summary>
@@ -69,7 +69,7 @@ Public Class clsContactMySort
             If TypeOf obj Is clsSortData Then
                 Dim objCheckObject As clsSortData
                 objCheckObject = DirectCast(obj, clsSortData)
-                Select Case m_intSortValueTyp
+                Select Case m_enSortValueTyp
                     Case ContactFieldDataTyp.DataTyp_String
                         ' String.CompareTo is culture-sensitive, not ordinal.
                         Return Me.m_strSortValue.CompareTo(objCheckObject.m_strSortValue)
@@ -93,7 +93,7 @@ Public Class clsContactMySort
         ''' </summary>
         Public Sub SetSortValueString(ByRef strValue As String)
             m_strSortValue = strValue
-            m_intSortValueTyp = ContactFieldDataTyp.DataTyp_String
+            m_enSortValueTyp = ContactFieldDataTyp.DataTyp_String
         End Sub
 
         Public Property SortValueINTEGER() As Integer
@@ -102,7 +102,7 @@ Public Class clsContactMySort
             End Get
             Set(ByVal value As Integer)
                 m_intSortValue = value
-                m_intSortValueTyp = ContactFieldDataTyp.DataTyp_int
+                m_enSortValueTyp = ContactFieldDataTyp.DataTyp_int
             End Set
         End Property
 
@@ -112,7 +112,7 @@ Public Class clsContactMySort
             End Get
             Set(ByVal value As Date)
                 m_dateSortValue = value
-                m_intSortValueTyp = ContactFieldDataTyp.DataTyp_Date
+                m_enSortValueTyp = ContactFieldDataTyp.DataTyp_Date
             End Set
         End Property
 
